@@ -1,0 +1,4 @@
+Imports ua
+Partial Public Class frmConfiguration
+	Inherits System.Windows.Forms.Form
+End Class
