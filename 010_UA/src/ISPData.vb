@@ -36,6 +36,8 @@ Public Class ISPData
             ISPReturnData = New exetelwireless(NewConfigurationData).ISPReturnData
         ElseIf NewConfigurationData.ISPName.ToLower = "g-node" Then
             ISPReturnData = New G_node(NewConfigurationData).ISPReturnData
+        ElseIf NewConfigurationData.ISPName.ToLower = "iinet" Then
+            ISPReturnData = New iiNet(NewConfigurationData).ISPReturnData
         ElseIf NewConfigurationData.ISPName.ToLower = "internode" Then
             ISPReturnData = New Internode(NewConfigurationData).ISPReturnData
         ElseIf NewConfigurationData.ISPName.ToLower = "isage" Then
