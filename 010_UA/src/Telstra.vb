@@ -16,13 +16,6 @@ Public Class Telstra
 
             Dim Usage As BigPondUsage.Usage
             Usage = New BigPondUsage.Usage(ConfigurationData.Username, ConfigurationData.Password)
-            If ConfigurationData.ProxyConnect Then
-                If ConfigurationData.ProxyLogin <> "" Then
-                    Usage.SetProxyWithAuth(ConfigurationData.ProxyName, Val(ConfigurationData.ProxyPort), ConfigurationData.ProxyLogin, ConfigurationData.ProxyPassword)
-                Else
-                    Usage.SetProxy(ConfigurationData.ProxyName, Val(ConfigurationData.ProxyPort))
-                End If
-            End If
             Usage.BrowseToPage("monthly")
 
             ' Only the second element of GetHtml's result is used. An empty string there is
