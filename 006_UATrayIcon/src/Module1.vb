@@ -244,7 +244,7 @@ Module Module1
         If UnixDetected() = False Then
             NewShell(Application.StartupPath, Application.StartupPath & Path.DirectorySeparatorChar & "uaupdate.exe", param, False, False)
         Else
-            NewShell(Application.StartupPath, "mono", "uaupdate.exe", False, False)
+            NewShell(Application.StartupPath, "mono", "uaupdate.exe " & param, False, False)
         End If
     End Sub
 #End Region
