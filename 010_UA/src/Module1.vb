@@ -112,6 +112,7 @@ Public Module Module1
             ConfigDocument.PreserveWhitespace = True
             ConfigDocument.Load(strFile)
             ReadFields(ConfigDocument.DocumentElement, NewConfigurationData)
+            ' The update check and the wallpaper's web images go through the proxy too.
             SetProxy(NewConfigurationData)
             Return True
         Catch ex As Exception
@@ -179,19 +180,6 @@ Public Module Module1
                 "<body><img id=""usage"" src=""" & strImage & """ /></body></html>")
         Catch ex As Exception
         End Try
-    End Sub
-
-    ''' <summary>
-    ''' With ProxyConnect set, every web request of the program goes through ProxyName:ProxyPort.
-    ''' </summary>
-    Public Sub SetProxy(ByVal NewConfigurationData As ConfigurationData)
-        If NewConfigurationData.ProxyConnect Then
-            Dim NewProxy As New WebProxy(NewConfigurationData.ProxyName, CInt(Val(NewConfigurationData.ProxyPort)))
-            If Not String.IsNullOrEmpty(NewConfigurationData.ProxyLogin) Then NewProxy.Credentials = New NetworkCredential(NewConfigurationData.ProxyLogin, NewConfigurationData.ProxyPassword)
-            WebRequest.DefaultWebProxy = NewProxy
-        Else
-            WebRequest.DefaultWebProxy = WebRequest.GetSystemWebProxy()
-        End If
     End Sub
 
     ''' <summary>
