@@ -122,7 +122,7 @@ Partial Public Module Module1
         Dim strUpdated As String = "-"
         If NewISPReturnData.LastUpdated <> Nothing Then strUpdated = Format(NewISPReturnData.LastUpdated, "d/MM h:mm tt")
         Rows.Add(New TextItem(NewConfigurationData.ISPName, strUpdated))
-        If NewISPReturnData.Status = 3 And NewISPReturnData.ErrorMessage <> "" Then Rows.Add(New TextItem("Error :", NewISPReturnData.ErrorMessage))
+        If NewISPReturnData.Status = 3 And NewISPReturnData.ErrorMessage <> "" Then Rows.Add(New TextItem(NewISPReturnData.ErrorMessage, ""))
         If NewConfigurationData.ShowISPGraph Then Rows.AddRange(NewISPReturnData.GraphItemList)
         If NewConfigurationData.ShowISPStats Then Rows.AddRange(NewISPReturnData.TextItemList)
         If NewConfigurationData.ShowNICStats And NewConfigurationData.RetrieveNICData And NewConfigurationData.LogEnabled Then
