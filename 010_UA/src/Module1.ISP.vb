@@ -124,24 +124,157 @@ Partial Public Module Module1
         Return New Date(Month.Year, Month.Month, Math.Min(intDay, Date.DaysInMonth(Month.Year, Month.Month)))
     End Function
 
+    ''' <summary>
+    ''' From the fetched figures and the plan: usage percentages, what is left in total and per day,
+    ''' the average used per day, whether offpeak time is now, and whether the line is shaped.
+    ''' An unlimited (or blank) limit leaves its percentage at 0 and shows "Unlimited".
+    ''' </summary>
     Public Sub ProcessISPData(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
-        Throw New NotImplementedException()
+        With NewISPReturnData
+            Dim PeakLimit As Single = CSng(Val(NewConfigurationData.PeakUsageLimit))
+            Dim OffpeakLimit As Single = CSng(Val(NewConfigurationData.OffpeakUsageLimit))
+            If NewConfigurationData.PeakUnlimited Then PeakLimit = 0
+            If NewConfigurationData.OffpeakUnlimited Then OffpeakLimit = 0
+
+            If PeakLimit > 0 Then .PeakUsageValue = .PeakDownload / PeakLimit * 100
+            .PeakUsageRemainingDescription = If(PeakLimit > 0, (PeakLimit - .PeakDownload).ToString & " MB", "Unlimited")
+            .PeakUsageRemainingPerDayDescription = PerDayDescription(PeakLimit - .PeakDownload, PeakLimit, .DaysLeft)
+            .PeakUsageAverageDescription = CStr(CInt(.PeakDownload / Math.Max(.DaysUsed, 1))) & " MB/Day (" & .DaysUsed & " Days)"
+
+            If NewConfigurationData.OffpeakAvailable Then
+                If OffpeakLimit > 0 Then .OffpeakUsageValue = .OffpeakDownload / OffpeakLimit * 100
+                .OffpeakUsageRemainingDescription = If(OffpeakLimit > 0, (OffpeakLimit - .OffpeakDownload).ToString & " MB", "Unlimited")
+                .OffpeakUsageRemainingPerDayDescription = PerDayDescription(OffpeakLimit - .OffpeakDownload, OffpeakLimit, .DaysLeft)
+                .OffpeakUsageAverageDescription = CStr(CInt(.OffpeakDownload / Math.Max(.DaysUsed, 1))) & " MB/Day (" & .DaysUsed & " Days)"
+
+                ' Offpeak runs from the start hour up to the end hour, past midnight when the
+                ' start is later, and all weekend when weekends are unlimited.
+                Dim StartHour As Integer = CInt(Val(NewConfigurationData.OffpeakStartHour))
+                Dim EndHour As Integer = CInt(Val(NewConfigurationData.OffpeakEndHour))
+                If StartHour <= EndHour Then
+                    .OffpeakNow = Now.Hour >= StartHour And Now.Hour < EndHour
+                Else
+                    .OffpeakNow = Now.Hour >= StartHour Or Now.Hour < EndHour
+                End If
+                If NewConfigurationData.OffpeakWeekendsUnlimited And (Now.DayOfWeek = DayOfWeek.Saturday Or Now.DayOfWeek = DayOfWeek.Sunday) Then .OffpeakNow = True
+            Else
+                .OffpeakNow = False
+            End If
+            .PeakNow = Not .OffpeakNow
+
+            ' A limit reached is shaped only when the plan says so; offpeak usage taken from
+            ' peak, or offpeak not available after the peak limit, follows the peak.
+            .PeakShaped = PeakLimit > 0 And .PeakDownload >= PeakLimit And NewConfigurationData.PeakReached = "Shaped"
+            If NewConfigurationData.OffpeakAvailable Then
+                Dim OffpeakOver As Boolean = OffpeakLimit > 0 And .OffpeakDownload >= OffpeakLimit
+                .OffpeakShaped = (OffpeakOver And NewConfigurationData.OffpeakReached = "Shaped") _
+                    Or (OffpeakOver And NewConfigurationData.OffpeakReached = "Usage taken from Peak" And .PeakShaped) _
+                    Or (.PeakShaped And Not NewConfigurationData.OffpeakAvailableAfterPeakReached)
+            End If
+            .ShapedNow = If(.OffpeakNow, .OffpeakShaped, .PeakShaped)
+        End With
     End Sub
 
-    Public Sub ProcessAlerts(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function SendMail(ByVal strMailServer As String, ByVal strMailTo As String, ByVal strSubject As String, ByVal strBody As String, ByVal bolShowErrors As Boolean) As Boolean
-        Throw New NotImplementedException()
+    ' "N MB/Day (D Days)"; with no days left the whole remainder is shown per day.
+    Private Function PerDayDescription(ByVal sngRemaining As Single, ByVal sngLimit As Single, ByVal sngDays As Single) As String
+        If sngLimit <= 0 Then Return "Unlimited"
+        Return CStr(CInt(sngRemaining / Math.Max(sngDays, 1))) & " MB/Day (" & sngDays & " Days)"
     End Function
 
-    Public Sub ComboAddISP(ByVal NewComboBox As ComboBox)
-        Throw New NotImplementedException()
+    ''' <summary>
+    ''' Alerts once per threshold in AlertValue for peak usage (Alert1Count) and, when offpeak is
+    ''' available, offpeak usage (Alert2Count), as a message window and/or an e-mail.
+    ''' </summary>
+    Public Sub ProcessAlerts(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
+        If Not NewConfigurationData.AlertEnable Then Exit Sub
+        Dim strPeak As String = IIf(NewConfigurationData.OffpeakAvailable, "peak ", "")
+        Dim tmpi As Integer = 0
+        For Each tmpstr As String In NewConfigurationData.AlertValue.Items
+            tmpi += 1
+            If Math.Floor(CInt(NewISPReturnData.PeakUsageValue)) >= CInt(Val(tmpstr)) And NewConfigurationData.Alert1Count < tmpi Then
+                NewConfigurationData.Alert1Count += 1
+                SendAlert(NewConfigurationData, NewISPReturnData, tmpstr, strPeak)
+            End If
+            If NewConfigurationData.OffpeakAvailable AndAlso Math.Floor(CInt(NewISPReturnData.OffpeakUsageValue)) >= CInt(Val(tmpstr)) And NewConfigurationData.Alert2Count < tmpi Then
+                NewConfigurationData.Alert2Count += 1
+                SendAlert(NewConfigurationData, NewISPReturnData, tmpstr, "offpeak ")
+            End If
+        Next
     End Sub
 
+    Private Sub SendAlert(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData, ByVal strValue As String, ByVal strKind As String)
+        CreateImageFile(NewConfigurationData, NewISPReturnData)
+        Dim strSubject As String = "You've used " & strValue & " of your " & strKind & "data allowance."
+        Dim strMessage As String = "You've reached " & strValue & " of your maximum " & strKind & "data allowance for this month."
+        If NewConfigurationData.AlertDialog Then
+            Dim tmpMsgForm As New frmMessage
+            tmpMsgForm.lblMessage.Text = strMessage
+            tmpMsgForm.Show()
+        End If
+        If NewConfigurationData.AlertEmail Then SendMail(NewConfigurationData.AlertMailServer, NewConfigurationData.AlertMailTo, strSubject, strMessage, False)
+    End Sub
+
+    ''' <summary>
+    ''' Sends a plain mail through strMailServer ("host" or "host:port"), from the To address.
+    ''' Returns False on failure, after a message box when bolShowErrors.
+    ''' </summary>
+    Public Function SendMail(ByVal strMailServer As String, ByVal strMailTo As String, ByVal strSubject As String, ByVal strBody As String, ByVal bolShowErrors As Boolean) As Boolean
+        Try
+            Dim Server() As String = strMailServer.Split(":"c)
+            Dim Client As New Mail.SmtpClient(Server(0), If(Server.Length > 1, CInt(Val(Server(1))), 25))
+            Client.Send(strMailTo, strMailTo, strSubject, strBody)
+            Return True
+        Catch ex As Exception
+            If bolShowErrors Then MessageBox.Show(ex.Message, "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return False
+        End Try
+    End Function
+
+    ' Every ISP that ISPData dispatches, as users see it, with its member site.
+    Private ReadOnly ISPList(,) As String = { _
+        {"aaNet", "https://www.aanet.com.au/"}, _
+        {"AAPT", "https://www.aapt.com.au/"}, _
+        {"AAPT New", "https://www.aapt.com.au/"}, _
+        {"Adam", "https://members.adam.com.au/"}, _
+        {"Amnet", "https://myaccount.amnet.com.au/"}, _
+        {"BettaMomentum", "http://tarka.momentuminternet.com.au/custdata/"}, _
+        {"Blitz", "https://members.blitzip.com.au/"}, _
+        {"Cirrus", "https://cms.cirruscomms.com.au/custdata/"}, _
+        {"ComCen", "https://lounge.comcen.com.au/"}, _
+        {"Dodo", "https://secure.dodo.com.au/"}, _
+        {"EFTel", "https://www.eftel.com/"}, _
+        {"Exetel", "https://www.exetel.com.au/"}, _
+        {"Exetel Wireless", "https://www.exetel.com.au/"}, _
+        {"G-Node", "https://www.g-node.com.au/"}, _
+        {"iiNet", "https://toolbox.iinet.net.au/"}, _
+        {"Internode", "https://www.internode.on.net/"}, _
+        {"iSage", "https://www.isage.net.au/"}, _
+        {"Netspace", "https://www.netspace.net.au/"}, _
+        {"OntheNet", "https://www.onthenet.com.au/"}, _
+        {"Optus", "https://memberservices.optuszoo.com.au/myusage/"}, _
+        {"Primus", "https://toolbox.iprimus.com.au/"}, _
+        {"Soul", "https://service.mysoul.com.au/"}, _
+        {"Spin", "https://my.spin.net.au/"}, _
+        {"SuperNerd", "https://www.supernerd.com.au/"}, _
+        {"Telstra", "https://my.bigpond.com/"}, _
+        {"TPG", "https://cyberstore.tpg.com.au/"}, _
+        {"Webshield", "https://custusage.webshield.net.au/"}, _
+        {"Westnet", "https://secure1.wn.com.au/"}}
+
+    Public Sub ComboAddISP(ByVal NewComboBox As ComboBox)
+        For intX As Integer = 0 To ISPList.GetUpperBound(0)
+            NewComboBox.Items.Add(New ISP(ISPList(intX, 0), ISPList(intX, 1)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The member site of the named ISP (any case), or "" when it is not in the list.
+    ''' </summary>
     Public Function GetISPHomePage(ByVal strISPName As String) As String
-        Throw New NotImplementedException()
+        For intX As Integer = 0 To ISPList.GetUpperBound(0)
+            If ISPList(intX, 0).ToLower = LCase(strISPName) Then Return ISPList(intX, 1)
+        Next
+        Return ""
     End Function
 
 End Module
