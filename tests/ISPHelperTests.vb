@@ -1,6 +1,9 @@
 Imports UA
 Imports Xunit
 
+' Tests share the data folder (uaimage.png) and the process-wide proxy, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class ISPHelperTests
 
     <Fact>
@@ -73,8 +76,10 @@ Public Class ISPHelperTests
         Dim cfg As New ConfigurationData With {.AlertEnable = True, .OffpeakAvailable = True}
         cfg.AlertValue.Items.AddRange(New Object() {"50%", "80%", "90%"})
         Dim ret As New ISPReturnData With {.PeakUsageValue = 85, .OffpeakUsageValue = 55}
+        IO.Directory.CreateDirectory(GetAppDataPath())
         ProcessAlerts(cfg, ret)
         ProcessAlerts(cfg, ret)
+        IO.File.Delete(GetAppDataPath() & "uaimage.png")
         Assert.Equal(2, cfg.Alert1Count)
         Assert.Equal(1, cfg.Alert2Count)
     End Sub
