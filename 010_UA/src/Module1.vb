@@ -112,12 +112,16 @@ Public Module Module1
             ConfigDocument.PreserveWhitespace = True
             ConfigDocument.Load(strFile)
             ReadFields(ConfigDocument.DocumentElement, NewConfigurationData)
-            ' The update check and the wallpaper's web images go through the proxy too.
-            SetProxy(NewConfigurationData)
-            Return True
         Catch ex As Exception
             Return False
         End Try
+        ' The update check and the wallpaper's web images go through the proxy too; a proxy name
+        ' that is no host name leaves the requests as they were.
+        Try
+            SetProxy(NewConfigurationData)
+        Catch ex As UriFormatException
+        End Try
+        Return True
     End Function
 
     ''' <summary>
