@@ -75,6 +75,9 @@ Public Class Primus
                         Response = Mid(Response2, ContentStart, ContentEnd - ContentStart)
                         ISPReturnData.PeakUpload = Val(ExtractText(Response, "m&nbsp;</td>", 0, ">", " ", 1))
                         ISPReturnData.PeakDownload = Val(ExtractText(Response, "m&nbsp;</td><td class=""clsTableBody"">", 0, "Body"">", " ", 1))
+                        ISPReturnData.LastUpdated = Now
+                        ProcessISPData(ConfigurationData, ISPReturnData)
+                        If ISPReturnData.ErrorMessage <> "" Then Exit Sub
                         ' The percentage is cut, not rounded, to one decimal. For 1234 MB of a
                         ' 5000 MB limit: 24.68 becomes 24.6%.
                         ISPReturnData.GraphItemList.Add(New GraphItem("Peak " & Format(Int(ISPReturnData.PeakDownload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & ISPReturnData.PeakDownload & " MB)", ISPReturnData.PeakDownload, Val(ConfigurationData.PeakUsageLimit), ISPReturnData.PeakNow))
