@@ -124,7 +124,7 @@ Public Class frmAdd
             AFormData = CType(FormParent, frmConfiguration).lstForm.Items(CType(FormParent, frmConfiguration).lstForm.SelectedIndex)
 
             If FormType = 0 Then 'isp form
-                AFormData.FormType = FormTypes.System
+                AFormData.FormType = WallpaperFormType.ImageForm
             Else 'web image form
                 AFormData.ShowLabel = chkShowLabel.Checked
                 AFormData.Label = txtLabel.Text

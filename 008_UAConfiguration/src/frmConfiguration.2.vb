@@ -14,7 +14,7 @@ Partial Public Class frmConfiguration
     ''' This starts False on every new form instance, like ISPFormAdded below. Neither flag carries
     ''' over between openings of the window.
     ''' </summary>
-    Dim ChangeMade As Boolean = False
+    Friend ChangeMade As Boolean = False
     ''' <summary>
     ''' As a field initializer, this is evaluated once per form instance, after the base Form
     ''' constructor and before InitializeComponent. It therefore cannot rely on any control here.

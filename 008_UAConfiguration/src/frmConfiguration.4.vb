@@ -174,22 +174,22 @@ Partial Public Class frmConfiguration
         ' A stored -1, which is the Visual Basic value of True, selects index 1. A stored 0
         ' selects index 0. Each of these combos must list its false choice first and its true
         ' choice second.
-        cboPeakUnlimited.SelectedIndex = Math.Abs(NewConfigurationData.PeakUnlimited)
+        cboPeakUnlimited.SelectedIndex = Math.Abs(CInt(NewConfigurationData.PeakUnlimited))
         txtPeakLimit.Text = NewConfigurationData.PeakUsageLimit
         cboPeakReached.Text = NewConfigurationData.PeakReached
-        cboOffpeakAvailable.SelectedIndex = Math.Abs(NewConfigurationData.OffpeakAvailable)
+        cboOffpeakAvailable.SelectedIndex = Math.Abs(CInt(NewConfigurationData.OffpeakAvailable))
         txtOffpeakStartHour.Text = NewConfigurationData.OffpeakStartHour
         txtOffpeakEndHour.Text = NewConfigurationData.OffpeakEndHour
         cboOffpeakTimeZone.Text = NewConfigurationData.OffpeakTimeZone
-        cboOffpeakUnlimited.SelectedIndex = Math.Abs(NewConfigurationData.OffpeakUnlimited)
+        cboOffpeakUnlimited.SelectedIndex = Math.Abs(CInt(NewConfigurationData.OffpeakUnlimited))
         txtOffpeakLimit.Text = NewConfigurationData.OffpeakUsageLimit
-        cboOffpeakWeekendsUnlimited.SelectedIndex = Math.Abs(NewConfigurationData.OffpeakWeekendsUnlimited)
+        cboOffpeakWeekendsUnlimited.SelectedIndex = Math.Abs(CInt(NewConfigurationData.OffpeakWeekendsUnlimited))
         cboOffpeakReached.Text = NewConfigurationData.OffpeakReached
-        cboOffpeakAvailableAfterPeakReached.SelectedIndex = Math.Abs(NewConfigurationData.OffpeakAvailableAfterPeakReached)
-        cboUploadCounted.SelectedIndex = Math.Abs(NewConfigurationData.UploadCounted)
-        cboUploadAvailable.SelectedIndex = Math.Abs(NewConfigurationData.UploadAvailable)
-        cboWAIXAvailable.SelectedIndex = Math.Abs(NewConfigurationData.WAIXAvailable)
-        cboExcessApplicable.SelectedIndex = Math.Abs(NewConfigurationData.ExcessApplicable)
+        cboOffpeakAvailableAfterPeakReached.SelectedIndex = Math.Abs(CInt(NewConfigurationData.OffpeakAvailableAfterPeakReached))
+        cboUploadCounted.SelectedIndex = Math.Abs(CInt(NewConfigurationData.UploadCounted))
+        cboUploadAvailable.SelectedIndex = Math.Abs(CInt(NewConfigurationData.UploadAvailable))
+        cboWAIXAvailable.SelectedIndex = Math.Abs(CInt(NewConfigurationData.WAIXAvailable))
+        cboExcessApplicable.SelectedIndex = Math.Abs(CInt(NewConfigurationData.ExcessApplicable))
         txtExcessRate.Text = NewConfigurationData.ExcessRate
         txtExcessMaxCharge.Text = NewConfigurationData.ExcessMaxCharge
         cboRolloverDay.Text = NewConfigurationData.RolloverDay

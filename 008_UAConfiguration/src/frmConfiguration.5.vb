@@ -151,7 +151,7 @@ Partial Public Class frmConfiguration
                 Cursor = Cursors.Default
                 ' Both conditions must pass: an OK status that still carries an error message
                 ' counts as a failure.
-                If ISPReturnData.Status <> Status.OK Or ISPReturnData.ErrorMessage <> "" Then
+                If ISPReturnData.Status <> 2 Or ISPReturnData.ErrorMessage <> "" Then ' 2: OK
                     MessageBox.Show(ISPReturnData.ErrorMessage, "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Else
                     NewConfigurationData.ISPValidated = True
@@ -413,7 +413,7 @@ Partial Public Class frmConfiguration
         Dim objfrmAdd As New frmAdd
         objfrmAdd.EditFlag = False
         objfrmAdd.FormParent = Me
-        ' FormType 0 marks an ISP form and 1 a web image form, matching the FormType.ISPForm test
+        ' FormType 0 marks an ISP form and 1 a web image form, matching the WallpaperFormType.ImageForm test
         ' in btnEditForm_Click.
         objfrmAdd.FormType = 0
         objfrmAdd.txtFormWidth.Text = Size.X.ToString
@@ -444,7 +444,7 @@ Partial Public Class frmConfiguration
             objfrmAdd.FormParent = Me
             ' An ISP form is always resized from the current settings. Its stored width and height
             ' are not reused.
-            If CType(lstForm.SelectedItem, UA.WallpaperFormData).FormType = FormType.ISPForm Then
+            If CType(lstForm.SelectedItem, UA.WallpaperFormData).FormType = WallpaperFormType.ImageForm Then
                 If Not ValidateGeneral() Then
                     Exit Sub
                 Else
@@ -498,7 +498,7 @@ Partial Public Class frmConfiguration
 
         Dim HasISPForms As Boolean = False
         For Each objwallpaperformdata As UA.WallpaperFormData In lstForm.Items
-            If objwallpaperformdata.FormType = FormType.ISPForm Then
+            If objwallpaperformdata.FormType = WallpaperFormType.ImageForm Then
                 HasISPForms = True
                 Exit For
             End If

@@ -153,7 +153,7 @@ Partial Public Class frmConfiguration
             Dim ISPFormExists As Boolean = False
             ' Every item in lstForm must be a WallpaperFormData, or this cast throws.
             For Each item As WallpaperFormData In Me.lstForm.Items
-                If item.FormType = FormType.ISP Then
+                If item.FormType = WallpaperFormType.ImageForm Then
                     ISPFormExists = True
                     Exit For
                 End If
