@@ -28,6 +28,13 @@ Module Module1
     Public Declare Auto Function DestroyIcon Lib "User32.dll" (ByVal hIcon As IntPtr) As Integer
     Private HIcon As IntPtr
 
+    'Mono: the drawn bitmap becomes the tray icon, then the previous drawn one is let go
+    Private Sub SetUnixIcon(ByVal NewBitmap As Bitmap)
+        Dim OldIcon As Icon = nfiUsage.Icon
+        nfiUsage.Icon = Icon.FromHandle(NewBitmap.GetHicon)
+        If OldIcon IsNot Nothing AndAlso OldIcon IsNot icoUA Then OldIcon.Dispose()
+    End Sub
+
     'Flags
     Public AppStartingFlag As Boolean = True
     Public AppClosingFlag As Boolean = False
@@ -368,7 +375,7 @@ Module Module1
                 HIcon = TempBitmap.GetHicon
                 nfiUsage.Icon = Icon.FromHandle(HIcon)
             Else
-                If Not nfiUsage.Icon Is Nothing Then nfiUsage.Icon.Dispose()
+                SetUnixIcon(TempBitmap)
             End If
 
             'This detirmines if we're showing statusses
@@ -455,7 +462,7 @@ Module Module1
                         HIcon = TempBitmap.GetHicon
                         nfiUsage.Icon = Icon.FromHandle(HIcon)
                     Else
-                        If Not nfiUsage.Icon Is Nothing Then nfiUsage.Icon.Dispose()
+                        SetUnixIcon(TempBitmap)
                     End If
                 Else
                     nfiUsage.Icon = icoUA
@@ -511,7 +518,7 @@ Module Module1
                     HIcon = TempBitmap.GetHicon
                     nfiUsage.Icon = Icon.FromHandle(HIcon)
                 Else
-                    If Not nfiUsage.Icon Is Nothing Then nfiUsage.Icon.Dispose()
+                    SetUnixIcon(TempBitmap)
                 End If
                 fntFont.Dispose()
                 scbBrush.Dispose()
@@ -627,7 +634,7 @@ Module Module1
                         HIcon = TempBitmap.GetHicon
                         nfiUsage.Icon = Icon.FromHandle(HIcon)
                     Else
-                        If Not nfiUsage.Icon Is Nothing Then nfiUsage.Icon.Dispose()
+                        SetUnixIcon(TempBitmap)
                     End If
 
                     g.Dispose()
