@@ -233,12 +233,12 @@ Module Module1
     Public Sub OpenMyUsage(ByVal sender As Object, ByVal e As EventArgs)
         'Spawns ISP's webpage
         Dim ISPHomePage As String = GetISPHomePage(NewConfigurationData.ISPName)
-        Process.Start(ISPHomePage)
+        If UnixDetected() Then NewShell(Application.StartupPath, "xdg-open", ISPHomePage, False, False) Else Process.Start(ISPHomePage) 'Mono does not open web addresses itself
     End Sub
 
     Public Sub OpenUsageAgent(ByVal sender As Object, ByVal e As EventArgs)
         'Spawns UA's homepage
-        Process.Start("http://usageagent.example/")
+        If UnixDetected() Then NewShell(Application.StartupPath, "xdg-open", "http://usageagent.example/", False, False) Else Process.Start("http://usageagent.example/")
     End Sub
 
     Public Sub CheckNewVersion(ByVal sender As Object, ByVal e As EventArgs)
