@@ -74,11 +74,16 @@ Public Class ISPTests
     <InlineData("webshield")>
     <InlineData("westnet")>
     Public Sub FetchReadsTheAccountsUsage(ByVal ispName As String)
-        Dim ret As ISPReturnData = New ISPData(StubConfiguration(ispName)).ISPReturnData
+        Dim cfg As ConfigurationData = StubConfiguration(ispName)
+        Dim account As Dictionary(Of String, Object) = Accounts()(ispName)
+        ' With UploadCounted the peak figure is download plus upload, as the ISP meters it.
+        Dim peak As Double = account("peak_download") + If(cfg.UploadCounted, account("peak_upload"), 0)
+
+        Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
 
         Assert.Equal("", ret.ErrorMessage)
         Assert.Equal(2, ret.Status)
-        Assert.Equal(CDbl(Accounts()(ispName)("peak_download")), CDbl(ret.PeakDownload), 1)
+        Assert.Equal(peak, CDbl(ret.PeakDownload), 1)
         Assert.NotEmpty(ret.GraphItemList)
         Assert.NotEmpty(ret.TextItemList)
     End Sub
