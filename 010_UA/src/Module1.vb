@@ -331,12 +331,13 @@ Public Module Module1
     End Sub
 
     ''' <summary>
-    ''' Enables every child control of a container; the callers then switch back off what must stay
-    ''' off.
+    ''' Enables every child control of a container, nested ones too; the callers then switch back off
+    ''' what must stay off.
     ''' </summary>
     Public Sub EnableControlChildren(ByVal NewControl As Control)
         For Each ChildControl As Control In NewControl.Controls
             ChildControl.Enabled = True
+            EnableControlChildren(ChildControl)
         Next
     End Sub
 
