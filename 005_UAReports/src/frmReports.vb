@@ -865,6 +865,14 @@ Public Class frmReports
             ' Offpeak settings are read once here, and every report uses these values.
             LoadConfiguration(NewConfigurationData)
 
+            ' Mono draws no cell text in a row lower than the (substituted) font's line plus the
+            ' cell margins, and 17 is lower than that.
+            If UnixDetected() = True Then
+                dgvDetailed.RowTemplate.Height = dgvDetailed.DefaultCellStyle.Font.Height + 7
+                dgvDaily.RowTemplate.Height = dgvDetailed.RowTemplate.Height
+                dgvMonthly.RowTemplate.Height = dgvDetailed.RowTemplate.Height
+            End If
+
             ' btnPurge_Click and cboMonths_SelectedIndexChanged test item indexes 0 to 5, so
             ' adding or reordering items changes what they do.
             cboMonths.Items.Add("")
