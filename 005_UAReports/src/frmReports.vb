@@ -419,7 +419,7 @@ Public Class frmReports
 
                 For i = MonthArray.Count - 1 To 0 Step -1
 
-                    row(0) = Format(CDate("1/" & Mid(MonthArray.Item(i).ToString, 5, 2) & "/" & Microsoft.VisualBasic.Left(MonthArray.Item(i).ToString, 4)), "MMM yyyy")
+                    row(0) = Format(Date.ParseExact(MonthArray.Item(i).ToString & "01", "yyyyMMdd", Nothing), "MMM yyyy")
                     row(1) = LastDownloadMB(i) & " MB"
                     row(2) = LastUploadMB(i) & " MB"
                     row(3) = Format(DownloadMBOffpeak(i) / 1024, "0.00") & " MB"
@@ -1006,8 +1006,8 @@ Public Class frmReports
             GetUniqueLogDate()
             cboDate.Items.Clear()
             For i As Integer = LogDateArray.Count - 1 To 0 Step -1
-                ' The items are rebuilt as dd/MM/yyyy text from the purged file.
-                cboDate.Items.Add(Microsoft.VisualBasic.Right(LogDateArray.Item(i).ToString, 2) & "/" & Mid(LogDateArray.Item(i).ToString, 5, 2) & "/" & Microsoft.VisualBasic.Left(LogDateArray.Item(i).ToString, 4))
+                ' The items are rebuilt from the purged file as in Load, so CDate reads them back.
+                cboDate.Items.Add(Format(Date.ParseExact(LogDateArray.Item(i).ToString, "yyyyMMdd", Nothing), ""))
             Next i
 
             If cboDate.Items.Count > 0 Then
