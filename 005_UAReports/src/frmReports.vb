@@ -419,7 +419,7 @@ Public Class frmReports
 
                 For i = MonthArray.Count - 1 To 0 Step -1
 
-                    row(0) = Format(CDate("1/" & Mid(MonthArray.Item(i).ToString, 5, 2) & "/" & Microsoft.VisualBasic.Left(MonthArray.Item(i).ToString, 4)), "MMM yyyy")
+                    row(0) = Format(Date.ParseExact(MonthArray.Item(i).ToString & "01", "yyyyMMdd", Nothing), "MMM yyyy")
                     row(1) = LastDownloadMB(i) & " MB"
                     row(2) = LastUploadMB(i) & " MB"
                     row(3) = Format(DownloadMBOffpeak(i) / 1024, "0.00") & " MB"
@@ -865,6 +865,14 @@ Public Class frmReports
             ' Offpeak settings are read once here, and every report uses these values.
             LoadConfiguration(NewConfigurationData)
 
+            ' Mono draws no cell text in a row lower than the (substituted) font's line plus the
+            ' cell margins, and 17 is lower than that.
+            If UnixDetected() = True Then
+                dgvDetailed.RowTemplate.Height = dgvDetailed.DefaultCellStyle.Font.Height + 7
+                dgvDaily.RowTemplate.Height = dgvDetailed.RowTemplate.Height
+                dgvMonthly.RowTemplate.Height = dgvDetailed.RowTemplate.Height
+            End If
+
             ' btnPurge_Click and cboMonths_SelectedIndexChanged test item indexes 0 to 5, so
             ' adding or reordering items changes what they do.
             cboMonths.Items.Add("")
@@ -998,8 +1006,8 @@ Public Class frmReports
             GetUniqueLogDate()
             cboDate.Items.Clear()
             For i As Integer = LogDateArray.Count - 1 To 0 Step -1
-                ' The items are rebuilt as dd/MM/yyyy text from the purged file.
-                cboDate.Items.Add(Microsoft.VisualBasic.Right(LogDateArray.Item(i).ToString, 2) & "/" & Mid(LogDateArray.Item(i).ToString, 5, 2) & "/" & Microsoft.VisualBasic.Left(LogDateArray.Item(i).ToString, 4))
+                ' The items are rebuilt from the purged file as in Load, so CDate reads them back.
+                cboDate.Items.Add(Format(Date.ParseExact(LogDateArray.Item(i).ToString, "yyyyMMdd", Nothing), ""))
             Next i
 
             If cboDate.Items.Count > 0 Then
