@@ -1,0 +1,60 @@
+Imports System.IO
+Imports UA
+Imports Xunit
+
+''' <summary>
+''' The tray icon's fetch (HandleThread, run by the timer and both Refresh items) through the ISP
+''' stand-in: the new figures are logged and exported, a failed fetch keeps the last good ones.
+''' </summary>
+<Collection("Data folder")>
+Public Class TrayTests
+    Implements IDisposable
+
+    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-tray-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
+        Directory.CreateDirectory(GetAppDataPath())
+        UATrayIcon.Module1.NewConfigurationData = ISPTests.StubConfiguration("westnet")
+        UATrayIcon.Module1.NewConfigurationData.ExportTextLog = True
+        UATrayIcon.Module1.NewConfigurationData.ExportDownload = True
+        UATrayIcon.Module1.nfiUsage.Icon = New System.Drawing.Icon(GetType(UATrayIcon.Module1).Assembly.GetManifestResourceStream("UATrayIcon.ua16x16.ico"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
+        Directory.Delete(Scratch, True)
+    End Sub
+
+    Private Function LogLength() As Long
+        Dim LogFile As New FileInfo(GetAppDataPath() & "usageagent.log")
+        Return If(LogFile.Exists, LogFile.Length, 0)
+    End Function
+
+    <Fact>
+    Public Sub FetchReplacesTheFiguresLogsAndExportsThem()
+        Dim Old As New ISPReturnData With {.Status = 2}
+        UATrayIcon.Module1.ISPReturnData = Old
+        UATrayIcon.Module1.HandleThread()
+        Dim Fetched As ISPReturnData = UATrayIcon.Module1.ISPReturnData
+        Assert.NotSame(Old, Fetched)
+        Assert.Equal(2, Fetched.Status)
+        Assert.Equal(12345.6, CDbl(Fetched.PeakDownload), 1)
+        Assert.Equal(54, LogLength())
+        Assert.Contains("12345.6", File.ReadAllText(GetAppDataPath() & "isp.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedFetchKeepsTheLastGoodFiguresWithTheWarning()
+        Dim LastGood As New ISPReturnData With {.Status = 1, .PeakDownload = 100}
+        UATrayIcon.Module1.ISPReturnData = LastGood
+        UATrayIcon.Module1.NewConfigurationData.ProxyPort = "1" ' nothing listens there
+        UATrayIcon.Module1.HandleThread()
+        Assert.Same(LastGood, UATrayIcon.Module1.ISPReturnData)
+        Assert.True(LastGood.ShowWarning)
+        Assert.Equal(2, LastGood.Status)
+        Assert.Equal(0, LogLength())
+    End Sub
+
+End Class
