@@ -413,7 +413,7 @@ Partial Public Class frmConfiguration
         Dim objfrmAdd As New frmAdd
         objfrmAdd.EditFlag = False
         objfrmAdd.FormParent = Me
-        ' FormType 0 marks an ISP form and 1 a web image form, matching the WallpaperFormType.ImageForm test
+        ' FormType 0 marks an ISP form and 1 a web image form, matching the FormType.ISPForm test
         ' in btnEditForm_Click.
         objfrmAdd.FormType = 0
         objfrmAdd.txtFormWidth.Text = Size.X.ToString
