@@ -204,7 +204,7 @@ Module Module1
                         If UnixDetected() = False Then
                             NewShell(AppDataPath, Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "uaimage.exe", "", True, False)
                         Else
-                            NewShell(Application.StartupPath, "mono", "uaimage.exe", False, False)
+                            NewShell(Application.StartupPath, "mono", "uaimage.exe", True, False)
                         End If
 
                         ' uaimage.png is expected to be in place once the call above returns. A
@@ -384,6 +384,7 @@ Module Module1
             ' 40 + 5 = 65. The y of OffsetY - 4 cancels the 4 px shift.
             NewBitmapGraphics.TranslateTransform(Math.Round(Val(FormData.Width) / 2), 4, MatrixOrder.Append)
             DrawOutlinedText(FormData.ShowBackground, Color.FromArgb(FormData.ForeColour), NewBitmapGraphics, TimeNow, TextFont, TextureWidth, OffsetY - 4, False)
+            NewBitmapGraphics.ResetTransform()
             OffsetY = 15
 
         End If
@@ -439,7 +440,7 @@ Module Module1
                     If PictureWidth > PictureHeight Then
 
                         CalculatedHeight = PictureHeight
-                        CalculatedWidth = PictureHeight / ImageRatio
+                        CalculatedWidth = PictureHeight * ImageRatio
 
                     Else
                         CalculatedWidth = PictureWidth
