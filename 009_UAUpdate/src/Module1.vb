@@ -37,7 +37,7 @@ Module Module1
                     Client.DownloadData("http://usageagent.sourceforge.net/new.txt"))
                 Dim result As DialogResult = MessageBox.Show("A new version of Usage Agent is available." & vbCrLf & vbCrLf & whatsnew & vbCrLf & vbCrLf & "Open the Usage Agent website?", "Usage Agent", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If result = DialogResult.Yes Then
-                    System.Diagnostics.Process.Start("http://usageagent.sourceforge.net/download.htm")
+                    If UA.UnixDetected() Then UA.NewShell(Application.StartupPath, "xdg-open", "http://usageagent.sourceforge.net/download.htm", False, False) Else System.Diagnostics.Process.Start("http://usageagent.sourceforge.net/download.htm") 'Mono does not open web addresses itself
                 End If
             Else
                 ' Silent mode hides only this message; error messages still appear.
