@@ -7,17 +7,13 @@ Imports Xunit
 ''' The settings window: a saved configuration shown and saved back, and the checks that refuse bad
 ''' input before the ISP is asked.
 ''' </summary>
-<Collection("Data folder")>
 Public Class ConfigurationTests
-    Implements IDisposable
+    Inherits DataFolderTest
 
-    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-config-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Private ReadOnly Window As frmConfiguration
 
     ' Saves a configuration that passes every check, then opens the window on it.
     Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
         Dim Saved As New ConfigurationData
         Saved.ISPName = "Internode" : Saved.ISPConnectionType = "adsl" : Saved.Username = "internodeuser" : Saved.Password = "internodepass"
         Saved.PeakUsageLimit = "25000" : Saved.PeakReached = "Shaped" : Saved.OffpeakAvailable = False
@@ -31,10 +27,9 @@ Public Class ConfigurationTests
         Window.Show()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Window.Dispose()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
-        Directory.Delete(Scratch, True)
+        MyBase.Dispose()
     End Sub
 
     Private Function Field(ByVal Name As String) As Control

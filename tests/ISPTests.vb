@@ -12,13 +12,17 @@ Imports Xunit
 ''' </summary>
 Public Class ISPTests
 
-    Public Shared Function Accounts() As Dictionary(Of String, Object)
+    ''' <summary>The stand-in's accounts file, found above the test assembly's folder.</summary>
+    Public Shared Function AccountsFile() As String
         Dim folder As New DirectoryInfo(Path.GetDirectoryName(GetType(ISPTests).Assembly.Location))
         Do Until File.Exists(Path.Combine(folder.FullName, "stubs", "isp", "accounts.json"))
             folder = folder.Parent
         Loop
-        Return New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(
-            File.ReadAllText(Path.Combine(folder.FullName, "stubs", "isp", "accounts.json")))
+        Return Path.Combine(folder.FullName, "stubs", "isp", "accounts.json")
+    End Function
+
+    Public Shared Function Accounts() As Dictionary(Of String, Object)
+        Return New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(File.ReadAllText(AccountsFile()))
     End Function
 
     ''' <summary>A configuration for the named ISP's account, fetching through the stand-in.</summary>

@@ -6,22 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' Settings file, log records and text export of UA's Module1, each in a scratch data folder.
 ''' </summary>
-<Collection("Data folder")>
 Public Class ModuleTests
-    Implements IDisposable
-
-    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-module-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
-        Directory.CreateDirectory(GetAppDataPath())
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
-        Directory.Delete(Scratch, True)
-    End Sub
+    Inherits DataFolderTest
 
     ' Gives every public field a value other than its default.
     Private Shared Sub Fill(ByVal Target As Object)

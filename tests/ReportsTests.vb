@@ -6,22 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' UAReports' daily and monthly tabs over a log written by WriteLog, offpeak hours 2 to 8.
 ''' </summary>
-<Collection("Data folder")>
 Public Class ReportsTests
-    Implements IDisposable
-
-    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-reports-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
-        Directory.CreateDirectory(GetAppDataPath())
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
-        Directory.Delete(Scratch, True)
-    End Sub
+    Inherits DataFolderTest
 
     ' WriteLog stamps records with today, so each is moved to its date and hour afterwards.
     Private Shared Sub Log(ByVal LogDate As Integer, ByVal LogHour As Byte, ByVal PeakDownload As Single, ByVal NICDownKB As Double)

@@ -6,25 +6,14 @@ Imports Xunit
 ''' The tray icon's fetch (HandleThread, run by the timer and both Refresh items) through the ISP
 ''' stand-in: the new figures are logged and exported, a failed fetch keeps the last good ones.
 ''' </summary>
-<Collection("Data folder")>
 Public Class TrayTests
-    Implements IDisposable
-
-    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-tray-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Inherits DataFolderTest
 
     Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
-        Directory.CreateDirectory(GetAppDataPath())
         UATrayIcon.Module1.NewConfigurationData = ISPTests.StubConfiguration("westnet")
         UATrayIcon.Module1.NewConfigurationData.ExportTextLog = True
         UATrayIcon.Module1.NewConfigurationData.ExportDownload = True
         UATrayIcon.Module1.nfiUsage.Icon = New System.Drawing.Icon(GetType(UATrayIcon.Module1).Assembly.GetManifestResourceStream("UATrayIcon.ua16x16.ico"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
-        Directory.Delete(Scratch, True)
     End Sub
 
     Private Function LogLength() As Long

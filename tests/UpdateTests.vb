@@ -9,20 +9,15 @@ Imports Xunit
 ''' site's version is not newer, and waits on the what's-new question when it is.
 ''' </summary>
 Public Class UpdateTests
+    Inherits DataFolderTest
 
     Private Function RunSilentCheck(ByVal strSiteVersion As String) As Boolean
-        Dim accountsFile As String = Path.Combine(FindStubFolder(), "accounts.json")
-        Dim original As String = File.ReadAllText(accountsFile)
-        Dim dataFolder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim previous As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Dim original As String = File.ReadAllText(ISPTests.AccountsFile())
         Try
             Dim accounts = ISPTests.Accounts()
             accounts("update")("version") = strSiteVersion
-            File.WriteAllText(accountsFile, New JavaScriptSerializer().Serialize(accounts))
-
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", dataFolder)
-            Dim cfg As ConfigurationData = ISPTests.StubConfiguration("adam")
-            Assert.True(SaveConfiguration(cfg, True, 0, 0))
+            File.WriteAllText(ISPTests.AccountsFile(), New JavaScriptSerializer().Serialize(accounts))
+            Assert.True(SaveConfiguration(ISPTests.StubConfiguration("adam"), True, 0, 0))
 
             Dim start As New ProcessStartInfo("mono", "UAUpdate.exe -silent")
             start.WorkingDirectory = Path.GetDirectoryName(GetType(UpdateTests).Assembly.Location)
@@ -33,18 +28,8 @@ Public Class UpdateTests
                 Return ended
             End Using
         Finally
-            File.WriteAllText(accountsFile, original)
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", previous)
-            If Directory.Exists(dataFolder) Then Directory.Delete(dataFolder, True)
+            File.WriteAllText(ISPTests.AccountsFile(), original)
         End Try
-    End Function
-
-    Private Function FindStubFolder() As String
-        Dim folder As New DirectoryInfo(Path.GetDirectoryName(GetType(UpdateTests).Assembly.Location))
-        Do Until Directory.Exists(Path.Combine(folder.FullName, "stubs", "isp"))
-            folder = folder.Parent
-        Loop
-        Return Path.Combine(folder.FullName, "stubs", "isp")
     End Function
 
     <Fact>

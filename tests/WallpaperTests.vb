@@ -8,27 +8,21 @@ Imports Xunit
 ''' UAWallpaper run as a program on a small X screen of its own, the ISP stand-in serving the ISP
 ''' and the web image.
 ''' </summary>
-<Collection("Data folder")>
 Public Class WallpaperTests
-    Implements IDisposable
+    Inherits DataFolderTest
 
-    Private ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "ua-wallpaper-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Private ReadOnly Screen As Process
 
     Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Scratch)
-        Directory.CreateDirectory(GetAppDataPath())
         Dim ScreenInfo As New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 400x300x24")
         ScreenInfo.UseShellExecute = False
         ScreenInfo.RedirectStandardOutput = True
         Screen = Process.Start(ScreenInfo)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Screen.Kill()
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfigHome)
-        Directory.Delete(Scratch, True)
+        MyBase.Dispose()
     End Sub
 
     Private Shared Function Panel(ByVal FormType As Integer, ByVal X As String, ByVal Y As String) As WallpaperFormData
