@@ -277,4 +277,39 @@ Partial Public Module Module1
         Return ""
     End Function
 
+    ''' <summary>
+    ''' The usage figures, graph and text items and alerts shared by the fetchers that read peak and
+    ''' offpeak download and upload: aaNet, AAPT, AAPTNew, EFTel, exetel, exetelwireless, Netspace and
+    ''' OntheNet.
+    ''' </summary>
+    Friend Sub AddUsageItems(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
+        ' The items below read the remaining and per-day values it fills; stop if it reports an
+        ' error.
+        ProcessISPData(NewConfigurationData, NewISPReturnData)
+        If NewISPReturnData.ErrorMessage <> "" Then Exit Sub
+
+        If NewConfigurationData.OffpeakAvailable Then
+            NewISPReturnData.GraphItemList.Add(New GraphItem("Peak " & Format(Math.Floor(NewISPReturnData.PeakDownload / Val(NewConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & NewISPReturnData.PeakDownload & " MB)", NewISPReturnData.PeakDownload, Val(NewConfigurationData.PeakUsageLimit), NewISPReturnData.PeakNow))
+            NewISPReturnData.GraphItemList.Add(New GraphItem("Offpeak " & Format(Math.Floor(NewISPReturnData.OffpeakDownload / Val(NewConfigurationData.OffpeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & NewISPReturnData.OffpeakDownload & " MB)", NewISPReturnData.OffpeakDownload, Val(NewConfigurationData.OffpeakUsageLimit), NewISPReturnData.OffpeakNow))
+        Else
+            NewISPReturnData.GraphItemList.Add(New GraphItem("Peak " & Format(Math.Floor(NewISPReturnData.PeakDownload / Val(NewConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & NewISPReturnData.PeakDownload & " MB)", NewISPReturnData.PeakDownload, Val(NewConfigurationData.PeakUsageLimit), False))
+        End If
+        NewISPReturnData.GraphItemList.Add(New GraphItem("Days Elapsed " & Format(NewISPReturnData.DaysUsed / (NewISPReturnData.DaysUsed + NewISPReturnData.DaysLeft) * 100, "#0") & "% (" & NewISPReturnData.DaysUsed & " Days)", NewISPReturnData.DaysUsed, NewISPReturnData.DaysUsed + NewISPReturnData.DaysLeft, False))
+
+        NewISPReturnData.TextItemList.Add(New TextItem("Peak Left :", NewISPReturnData.PeakUsageRemainingDescription))
+        NewISPReturnData.TextItemList.Add(New TextItem("Peak Avg. Left :", NewISPReturnData.PeakUsageRemainingPerDayDescription))
+        If NewConfigurationData.OffpeakAvailable Then
+            NewISPReturnData.TextItemList.Add(New TextItem("Offpeak D/L Left :", NewISPReturnData.OffpeakUsageRemainingDescription))
+            NewISPReturnData.TextItemList.Add(New TextItem("Offpeak Avg. Left :", NewISPReturnData.OffpeakUsageRemainingPerDayDescription))
+        End If
+        NewISPReturnData.TextItemList.Add(New TextItem("Uploads :", NewISPReturnData.PeakUpload + NewISPReturnData.OffpeakUpload & " MB"))
+        If Not NewISPReturnData.ShapedNow Then
+            NewISPReturnData.TextItemList.Add(New TextItem("Shaped :", "NO"))
+        Else
+            NewISPReturnData.TextItemList.Add(New TextItem("Shaped :", "YES"))
+        End If
+
+        ProcessAlerts(NewConfigurationData, NewISPReturnData)
+    End Sub
+
 End Module

@@ -26,34 +26,7 @@ Public Class exetel
             ISPReturnData.OffpeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_download"))
             ISPReturnData.OffpeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_upload"))
             ISPReturnData.LastUpdated = Now
-
-            ' The items below read the remaining and per-day values it fills; stop if it reports an
-            ' error.
-            ProcessISPData(ConfigurationData, ISPReturnData)
-            If ISPReturnData.ErrorMessage <> "" Then Exit Sub
-
-            If ConfigurationData.OffpeakAvailable Then
-                ISPReturnData.GraphItemList.Add(New GraphItem("Peak " & Format(Math.Floor(ISPReturnData.PeakDownload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & ISPReturnData.PeakDownload & " MB)", ISPReturnData.PeakDownload, Val(ConfigurationData.PeakUsageLimit), ISPReturnData.PeakNow))
-                ISPReturnData.GraphItemList.Add(New GraphItem("Offpeak " & Format(Math.Floor(ISPReturnData.OffpeakDownload / Val(ConfigurationData.OffpeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & ISPReturnData.OffpeakDownload & " MB)", ISPReturnData.OffpeakDownload, Val(ConfigurationData.OffpeakUsageLimit), ISPReturnData.OffpeakNow))
-            Else
-                ISPReturnData.GraphItemList.Add(New GraphItem("Peak " & Format(Math.Floor(ISPReturnData.PeakDownload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & ISPReturnData.PeakDownload & " MB)", ISPReturnData.PeakDownload, Val(ConfigurationData.PeakUsageLimit), False))
-            End If
-            ISPReturnData.GraphItemList.Add(New GraphItem("Days Elapsed " & Format(ISPReturnData.DaysUsed / (ISPReturnData.DaysUsed + ISPReturnData.DaysLeft) * 100, "#0") & "% (" & ISPReturnData.DaysUsed & " Days)", ISPReturnData.DaysUsed, ISPReturnData.DaysUsed + ISPReturnData.DaysLeft, False))
-
-            ISPReturnData.TextItemList.Add(New TextItem("Peak Left :", ISPReturnData.PeakUsageRemainingDescription))
-            ISPReturnData.TextItemList.Add(New TextItem("Peak Avg. Left :", ISPReturnData.PeakUsageRemainingPerDayDescription))
-            If ConfigurationData.OffpeakAvailable Then
-                ISPReturnData.TextItemList.Add(New TextItem("Offpeak D/L Left :", ISPReturnData.OffpeakUsageRemainingDescription))
-                ISPReturnData.TextItemList.Add(New TextItem("Offpeak Avg. Left :", ISPReturnData.OffpeakUsageRemainingPerDayDescription))
-            End If
-            ISPReturnData.TextItemList.Add(New TextItem("Uploads :", ISPReturnData.PeakUpload + ISPReturnData.OffpeakUpload & " MB"))
-            If Not ISPReturnData.ShapedNow Then
-                ISPReturnData.TextItemList.Add(New TextItem("Shaped :", "NO"))
-            Else
-                ISPReturnData.TextItemList.Add(New TextItem("Shaped :", "YES"))
-            End If
-
-            ProcessAlerts(ConfigurationData, ISPReturnData)
+            AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message
         End Try
