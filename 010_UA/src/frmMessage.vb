@@ -29,6 +29,21 @@ Public Class frmMessage
         Me.Controls.AddRange(New Control() {lblMessage, btnOK})
     End Sub
 
+    ''' <summary>
+    ''' Shows the message without waiting. Alerts also come from threads that pump no messages
+    ''' (a worker thread, or a Sub Main about to end), so there the window runs on a thread of
+    ''' its own until OK closes it.
+    ''' </summary>
+    Public Shadows Sub Show()
+        If Application.MessageLoop Then
+            MyBase.Show()
+        Else
+            Dim MessageThread As New Threading.Thread(Sub() Application.Run(Me))
+            MessageThread.SetApartmentState(Threading.ApartmentState.STA)
+            MessageThread.Start()
+        End If
+    End Sub
+
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
         Me.Close()
     End Sub
