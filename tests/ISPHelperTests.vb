@@ -28,12 +28,12 @@ Public Class ISPHelperTests
 
     <Fact>
     Public Sub UsageGivesPercentRemainingAndPerDay()
-        Dim cfg As New ConfigurationData With {.PeakUsageLimit = "1000", .OffpeakAvailable = False}
-        Dim ret As New ISPReturnData With {.PeakDownload = 400, .DaysUsed = 24, .DaysLeft = 6}
+        Dim cfg As New ConfigurationData With {.PeakUsageLimit = "4000", .OffpeakAvailable = False}
+        Dim ret As New ISPReturnData With {.PeakDownload = 3642.6F, .DaysUsed = 24, .DaysLeft = 6}
         ProcessISPData(cfg, ret)
-        Assert.Equal(40.0F, ret.PeakUsageValue)
-        Assert.Equal("600 MB", ret.PeakUsageRemainingDescription)
-        Assert.Equal("100 MB/Day (6 Days)", ret.PeakUsageRemainingPerDayDescription)
+        Assert.Equal(91.1, ret.PeakUsageValue, 1)
+        Assert.Equal(Format(357.4, "") & " MB", ret.PeakUsageRemainingDescription)
+        Assert.Equal("60 MB/Day (6 Days)", ret.PeakUsageRemainingPerDayDescription)
         Assert.True(ret.PeakNow)
         Assert.False(ret.ShapedNow)
     End Sub
@@ -60,15 +60,16 @@ Public Class ISPHelperTests
     <Fact>
     Public Sub DuringOffpeakHoursOffpeakShapingApplies()
         Dim cfg As New ConfigurationData With {.PeakUsageLimit = "1000", .PeakReached = "Shaped", .OffpeakAvailable = True, _
-            .OffpeakStartHour = Now.Hour.ToString, .OffpeakEndHour = ((Now.Hour + 2) Mod 24).ToString, .OffpeakUsageLimit = "2000", .OffpeakReached = "Shaped"}
-        Dim ret As New ISPReturnData With {.PeakDownload = 1000, .OffpeakDownload = 500, .DaysLeft = 10}
+            .OffpeakStartHour = Now.Hour.ToString, .OffpeakEndHour = ((Now.Hour + 2) Mod 24).ToString, .OffpeakUsageLimit = "4000", .OffpeakReached = "Shaped"}
+        Dim ret As New ISPReturnData With {.PeakDownload = 1000, .OffpeakDownload = 3642.6F, .DaysLeft = 10}
         ProcessISPData(cfg, ret)
         Assert.True(ret.OffpeakNow)
         Assert.False(ret.PeakNow)
         Assert.True(ret.PeakShaped)
         Assert.False(ret.ShapedNow)
-        Assert.Equal(25.0F, ret.OffpeakUsageValue)
-        Assert.Equal("150 MB/Day (10 Days)", ret.OffpeakUsageRemainingPerDayDescription)
+        Assert.Equal(91.1, ret.OffpeakUsageValue, 1)
+        Assert.Equal(Format(357.4, "") & " MB", ret.OffpeakUsageRemainingDescription)
+        Assert.Equal("36 MB/Day (10 Days)", ret.OffpeakUsageRemainingPerDayDescription)
     End Sub
 
     <Fact>

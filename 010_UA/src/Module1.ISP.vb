@@ -137,13 +137,13 @@ Partial Public Module Module1
             If NewConfigurationData.OffpeakUnlimited Then OffpeakLimit = 0
 
             If PeakLimit > 0 Then .PeakUsageValue = .PeakDownload / PeakLimit * 100
-            .PeakUsageRemainingDescription = If(PeakLimit > 0, (PeakLimit - .PeakDownload).ToString & " MB", "Unlimited")
+            .PeakUsageRemainingDescription = If(PeakLimit > 0, (CDec(PeakLimit) - CDec(.PeakDownload)).ToString & " MB", "Unlimited")
             .PeakUsageRemainingPerDayDescription = PerDayDescription(PeakLimit - .PeakDownload, PeakLimit, .DaysLeft)
             .PeakUsageAverageDescription = CStr(CInt(.PeakDownload / Math.Max(.DaysUsed, 1))) & " MB/Day (" & .DaysUsed & " Days)"
 
             If NewConfigurationData.OffpeakAvailable Then
                 If OffpeakLimit > 0 Then .OffpeakUsageValue = .OffpeakDownload / OffpeakLimit * 100
-                .OffpeakUsageRemainingDescription = If(OffpeakLimit > 0, (OffpeakLimit - .OffpeakDownload).ToString & " MB", "Unlimited")
+                .OffpeakUsageRemainingDescription = If(OffpeakLimit > 0, (CDec(OffpeakLimit) - CDec(.OffpeakDownload)).ToString & " MB", "Unlimited")
                 .OffpeakUsageRemainingPerDayDescription = PerDayDescription(OffpeakLimit - .OffpeakDownload, OffpeakLimit, .DaysLeft)
                 .OffpeakUsageAverageDescription = CStr(CInt(.OffpeakDownload / Math.Max(.DaysUsed, 1))) & " MB/Day (" & .DaysUsed & " Days)"
 
