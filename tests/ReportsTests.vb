@@ -4,15 +4,16 @@ Imports UA
 Imports Xunit
 
 ''' <summary>
-''' UAReports' daily and monthly tabs over a log written by WriteLog, offpeak hours 2 to 8.
+''' UAReports' detailed, daily and monthly tabs over a log written by WriteLog, offpeak hours 2 to 8.
 ''' </summary>
 Public Class ReportsTests
     Inherits DataFolderTest
 
     ' WriteLog stamps records with today, so each is moved to its date and hour afterwards.
-    Private Shared Sub Log(ByVal LogDate As Integer, ByVal LogHour As Byte, ByVal PeakDownload As Single, ByVal NICDownKB As Double)
+    Private Shared Sub Log(ByVal LogDate As Integer, ByVal LogHour As Byte, ByVal PeakDownload As Single, ByVal NICDownKB As Double, Optional ByVal PeakUpload As Single = 0)
         Dim Fetched As New ISPReturnData
         Fetched.PeakDownload = PeakDownload
+        Fetched.PeakUpload = PeakUpload
         WriteLog(Fetched, True, NICDownKB * 1024, 1024)
         Using LogStream As New FileStream(GetAppDataPath() & "usageagent.log", FileMode.Open)
             LogStream.Seek(-54, SeekOrigin.End)
@@ -27,7 +28,7 @@ Public Class ReportsTests
     End Function
 
     <Fact>
-    Public Sub DailyAndMonthlyTabsSumTheLogPeakAndOffpeakApart()
+    Public Sub ReportTabsSumTheLogPeakAndOffpeakApart()
         Dim Settings As New ConfigurationData
         Settings.OffpeakStartHour = "2"
         Settings.OffpeakEndHour = "8"
@@ -35,10 +36,13 @@ Public Class ReportsTests
         Log(20261127, 10, 100, 1000)
         Log(20261128, 3, 150, 3048)
         Log(20261128, 12, 180, 4072)
-        Log(20261201, 12, 30, 4584)
+        Log(20261201, 1, 5, 4072, 1)
+        Log(20261201, 12, 30, 4584, 3)
 
         Using Reports As New UAReports.frmReports
             Reports.Show()
+            ' The 1st has no day before it, so its Detailed totals are its newest figures.
+            Assert.Equal({"Totals", "30.00 MB", "3.00 MB"}, Cells(Reports.dgvDetailed, 3, 0, 2, 3))
             Reports.TabControl1.SelectedIndex = 1
             ' Newest day first; a day is its last figure less the day before's, but not on the 1st.
             Assert.Equal(5, Reports.dgvDaily.Rows.Count)

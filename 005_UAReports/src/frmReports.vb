@@ -694,10 +694,13 @@ Public Class frmReports
             LogReader.Close()
             filestr.Close()
 
-            ' On the first of a month no baseline row is added, and the download total is the
-            ' day's newest value itself.
+            ' On the first of a month no baseline row is added, and each total is the day's
+            ' newest value itself.
             If Format(CDate(cboDate.Text), "dd") = "01" Then
                 DayEndDownloadMB = 0
+                DayEndUploadMB = 0
+                DayEndDownloadKB = 0
+                DayEndUploadKB = 0
             Else
                 ' The previous date's figures become DayEnd*, so each total is the day's newest
                 ' value minus the newest value of the date before. Example: 250 and 230 give 20.
