@@ -26,7 +26,6 @@ Public Class AAPT
             ISPReturnData.PeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "PeakUpload"))
             ISPReturnData.OffpeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "OffpeakDownload"))
             ISPReturnData.OffpeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "OffpeakUpload"))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

@@ -24,7 +24,6 @@ Public Class AAPTNew
             ISPReturnData.PeakUpload = Val(ExtractText(Response, ">Peak Uploads<", 0, "<td>", "</td>", 1))
             ISPReturnData.OffpeakDownload = Val(ExtractText(Response, ">Off Peak Downloads<", 0, "<td>", "</td>", 1))
             ISPReturnData.OffpeakUpload = Val(ExtractText(Response, ">Off Peak Uploads<", 0, "<td>", "</td>", 1))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

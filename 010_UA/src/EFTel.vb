@@ -22,7 +22,6 @@ Public Class EFTel
             ISPReturnData.PeakUpload = Val(ExtractText(Response, "Peak upload:", 0, "<b>", "</b>", 1))
             ISPReturnData.OffpeakDownload = Val(ExtractText(Response, "Off-peak download:", 0, "<b>", "</b>", 1))
             ISPReturnData.OffpeakUpload = Val(ExtractText(Response, "Off-peak upload:", 0, "<b>", "</b>", 1))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

@@ -280,9 +280,10 @@ Partial Public Module Module1
     ''' <summary>
     ''' The usage figures, graph and text items and alerts shared by the fetchers that read peak and
     ''' offpeak download and upload: aaNet, AAPT, AAPTNew, EFTel, exetel, exetelwireless, Netspace and
-    ''' OntheNet.
+    ''' OntheNet. Their figures are read now, so LastUpdated is now.
     ''' </summary>
     Friend Sub AddUsageItems(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
+        NewISPReturnData.LastUpdated = Now
         ' The items below read the remaining and per-day values it fills; stop if it reports an
         ' error.
         ProcessISPData(NewConfigurationData, NewISPReturnData)

@@ -24,7 +24,6 @@ Public Class Netspace
             ISPReturnData.PeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "PeakUpload"))
             ISPReturnData.OffpeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "OffPeakDownload"))
             ISPReturnData.OffpeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "OffPeakUpload"))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

@@ -25,7 +25,6 @@ Public Class OntheNet
             ISPReturnData.PeakUpload = Val(ExtractText(Response, "class=""peak-up""", 0, ">", "<", 1))
             ISPReturnData.OffpeakDownload = Val(ExtractText(Response, "class=""offpeak-down""", 0, ">", "<", 1))
             ISPReturnData.OffpeakUpload = Val(ExtractText(Response, "class=""offpeak-up""", 0, ">", "<", 1))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

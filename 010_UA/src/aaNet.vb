@@ -24,7 +24,6 @@ Public Class aaNet
             ISPReturnData.PeakUpload = Val(ExtractText(Response, "id=""peakup""", 0, ">", "<", 1))
             ISPReturnData.OffpeakDownload = Val(ExtractText(Response, "id=""offpeakdown""", 0, ">", "<", 1))
             ISPReturnData.OffpeakUpload = Val(ExtractText(Response, "id=""offpeakup""", 0, ">", "<", 1))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

@@ -7,10 +7,15 @@ Public Class exetel
     Private CookieContainer As New Net.CookieContainer
 
     Public Sub New(ByVal ConfigurationData As ConfigurationData)
+        Me.New(ConfigurationData, "https://www.exetel.com.au/members/usagemeter_xml.php")
+    End Sub
+
+    ' exetelwireless reads the same XML from its own meter address.
+    Protected Sub New(ByVal ConfigurationData As ConfigurationData, ByVal strMeterURL As String)
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Response As String = ISPGet("https://www.exetel.com.au/members/usagemeter_xml.php?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
+            Dim Response As String = ISPGet(strMeterURL & "?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
 
             ' Checked before LoadXml, as the failure answer is not the usage XML.
@@ -25,7 +30,6 @@ Public Class exetel
             ISPReturnData.PeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "peak_upload"))
             ISPReturnData.OffpeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_download"))
             ISPReturnData.OffpeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_upload"))
-            ISPReturnData.LastUpdated = Now
             AddUsageItems(ConfigurationData, ISPReturnData)
         Catch ex As Exception
             ISPReturnData.ErrorMessage = ex.Message

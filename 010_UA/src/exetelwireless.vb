@@ -1,33 +1,11 @@
 ''' <summary>
-''' Reads exetel wireless usage from the members' XML usage meter and fills ISPReturnData. Errors
-''' are reported in ISPReturnData.ErrorMessage, not thrown.
+''' Reads exetel wireless usage from the members' XML usage meter, as exetel does for ADSL, and
+''' fills ISPReturnData. Errors are reported in ISPReturnData.ErrorMessage, not thrown.
 ''' </summary>
 Public Class exetelwireless
-    Public ISPReturnData As New ISPReturnData
-    Private CookieContainer As New Net.CookieContainer
+    Inherits exetel
 
     Public Sub New(ByVal ConfigurationData As ConfigurationData)
-        Try
-            SetRolloverDate(ConfigurationData, ISPReturnData)
-
-            Dim Response As String = ISPGet("https://www.exetel.com.au/members/wireless_usagemeter_xml.php?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
-            If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
-
-            If Response.Contains("Invalid Login") Then
-                ISPReturnData.ErrorMessage = "Login Failed"
-                Exit Sub
-            End If
-            Dim UsageXMLDoc As New Xml.XmlDocument
-            UsageXMLDoc.LoadXml(Response)
-
-            ISPReturnData.PeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "peak_download"))
-            ISPReturnData.PeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "peak_upload"))
-            ISPReturnData.OffpeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_download"))
-            ISPReturnData.OffpeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "offpeak_upload"))
-            ISPReturnData.LastUpdated = Now
-            AddUsageItems(ConfigurationData, ISPReturnData)
-        Catch ex As Exception
-            ISPReturnData.ErrorMessage = ex.Message
-        End Try
+        MyBase.New(ConfigurationData, "https://www.exetel.com.au/members/wireless_usagemeter_xml.php")
     End Sub
 End Class
