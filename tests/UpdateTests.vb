@@ -32,14 +32,18 @@ Public Class UpdateTests
         End Try
     End Function
 
-    <Fact>
-    Public Sub OlderSiteVersionEndsSilently()
-        Assert.True(RunSilentCheck("0.9.0"))
+    <Theory>
+    <InlineData("0.9.0")>
+    <InlineData("1.0.0.0")>
+    Public Sub OlderOrSameSiteVersionEndsSilently(ByVal strSiteVersion As String)
+        Assert.True(RunSilentCheck(strSiteVersion))
     End Sub
 
-    <Fact>
-    Public Sub NewerSiteVersionAsksToOpenTheDownloadPage()
-        Assert.False(RunSilentCheck("1.1.0"))
+    <Theory>
+    <InlineData("1.1.0")>
+    <InlineData("2.0")>
+    Public Sub NewerSiteVersionAsksToOpenTheDownloadPage(ByVal strSiteVersion As String)
+        Assert.False(RunSilentCheck(strSiteVersion))
     End Sub
 
 End Class

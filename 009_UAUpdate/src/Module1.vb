@@ -30,9 +30,8 @@ Module Module1
 
             Dim VersionString As String = System.Text.Encoding.ASCII.GetString( _
                 Client.DownloadData("http://usageagent.sourceforge.net/version.txt"))
-            ' Dots are stripped and the digits compared as one number, e.g. "1.4.0" becomes 140
-            ' against "1.3.0" as 130.
-            If Val(Replace(VersionString, ".", "")) > Val(Replace(Application.ProductVersion, ".", "")) Then
+            ' The versions are compared part by part, e.g. "1.10.0" is newer than "1.9.0".
+            If FullVersion(VersionString) > FullVersion(Application.ProductVersion) Then
                 Dim whatsnew As String = System.Text.Encoding.ASCII.GetString( _
                     Client.DownloadData("http://usageagent.sourceforge.net/new.txt"))
                 Dim result As DialogResult = MessageBox.Show("A new version of Usage Agent is available." & vbCrLf & vbCrLf & whatsnew & vbCrLf & vbCrLf & "Open the Usage Agent website?", "Usage Agent", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
@@ -52,4 +51,10 @@ Module Module1
         End Try
 
     End Sub
+
+    ' A version with its missing parts as 0, so "1.4" and "1.4.0.0" compare equal.
+    Private Function FullVersion(ByVal strVersion As String) As Version
+        Dim v As New Version(strVersion.Trim)
+        Return New Version(v.Major, v.Minor, Math.Max(v.Build, 0), Math.Max(v.Revision, 0))
+    End Function
 End Module
