@@ -1,3 +1,5 @@
+Imports System.IO
+Imports System.Web.Script.Serialization
 Imports BigPondUsage
 Imports Xunit
 
@@ -15,17 +17,27 @@ Public Class BigPondUsageTests
         Assert.Contains("has not been downloaded", ex.Message)
     End Sub
 
-    <Fact>
-    Public Sub DownloadUsageSignsOnAndReadsThePages()
-        ' The telstra account of stubs/isp/accounts.json.
-        Dim usage As New Usage("bpuser@bigpond.com", "bp-pass")
-        usage.SetProxy("127.0.0.1", StubPort())
-        usage.DownloadUsage()
-        Assert.Equal("BigPond Elite Broadband 12GB", usage.Plan)
-        Assert.Equal(12000.0, usage.UsageAllowance)
-        Assert.Equal(3642.6, usage.CurrentUsage, 2)
-        Assert.Equal(3210.5, usage.CurrentDownloadedUsage, 2)
-        Assert.Equal(432.1, usage.CurrentUploadedUsage, 2)
+    <Theory>
+    <InlineData("bp-pass")>
+    <InlineData("bp+pass #1")>
+    Public Sub DownloadUsageSignsOnAndReadsThePages(ByVal strPassword As String)
+        ' The telstra account of stubs/isp/accounts.json, with the password given.
+        Dim original As String = File.ReadAllText(ISPTests.AccountsFile())
+        Try
+            Dim accounts = ISPTests.Accounts()
+            accounts("telstra")("password") = strPassword
+            File.WriteAllText(ISPTests.AccountsFile(), New JavaScriptSerializer().Serialize(accounts))
+            Dim usage As New Usage("bpuser@bigpond.com", strPassword)
+            usage.SetProxy("127.0.0.1", StubPort())
+            usage.DownloadUsage()
+            Assert.Equal("BigPond Elite Broadband 12GB", usage.Plan)
+            Assert.Equal(12000.0, usage.UsageAllowance)
+            Assert.Equal(3642.6, usage.CurrentUsage, 2)
+            Assert.Equal(3210.5, usage.CurrentDownloadedUsage, 2)
+            Assert.Equal(432.1, usage.CurrentUploadedUsage, 2)
+        Finally
+            File.WriteAllText(ISPTests.AccountsFile(), original)
+        End Try
     End Sub
 
     <Fact>
@@ -34,6 +46,13 @@ Public Class BigPondUsageTests
         usage.SetProxy("127.0.0.1", StubPort())
         Dim ex = Assert.Throws(Of UsageDownloadException)(Sub() usage.DownloadUsage())
         Assert.IsType(Of UserNamePasswordException)(ex.InnerException)
+        ex = Assert.Throws(Of UsageDownloadException)(Sub() usage.BrowseToPage("myusage"))
+        Assert.IsType(Of UserNamePasswordException)(ex.InnerException)
+
+        ' The right password, given afterwards, is the one the next sign-on uses.
+        usage.Password = "bp-pass"
+        usage.DownloadUsage()
+        Assert.Equal(3642.6, usage.CurrentUsage, 2)
     End Sub
 
 End Class

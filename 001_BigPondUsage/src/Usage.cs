@@ -50,8 +50,8 @@ namespace BigPondUsage
         /// <param name="port">The port number that the proxy server monitors. The valid range is 0 to 65535.</param>
         public void SetProxy(string hostName, int port)
         {
-            // The login object is created on first use with the current credentials; later changes
-            // to UserName or Password do not reach an existing login.
+            // The login object is created on first use with the current credentials, and made
+            // anew when UserName or Password changes.
             if (login == null)
             {
                 login = new BigPondSMLogin(username, password);
@@ -253,12 +253,13 @@ namespace BigPondUsage
                     browseToHtml = this.login.browseTo(url.AbsoluteUri);
                 }
 
-                // Check if login successfull
-                if (Utils.substring(browseToHtml, "<title>", "</title>") == "LOG INTO BIGPOND")
+                // Check if login successfull, on the page just fetched
+                string pageHtml = url.AbsoluteUri == "https://my.bigpond.com/mybigpond/myaccount/myusage/default.do" ? myUsageHtml : browseToHtml;
+                if (Utils.substring(pageHtml, "<title>", "</title>") == "LOG INTO BIGPOND")
                 {
                     throw new UserNamePasswordException(Properties.Resources.UserNamePasswordExceptionString1);
                 }
-                else if (Utils.substring(myUsageHtml, "<title>", "</title>") == "Telstra BigPond")
+                else if (Utils.substring(pageHtml, "<title>", "</title>") == "Telstra BigPond")
                 {
                     throw new UserNamePasswordException(Properties.Resources.UserNamePasswordExceptionString1);
                 }
@@ -295,6 +296,8 @@ namespace BigPondUsage
             set
             {
                 username = value;
+                // An earlier login signs on again with the new credentials, keeping its proxy.
+                if (login != null) login = new BigPondSMLogin(username, password) { useProxy = login.useProxy, proxy = login.proxy };
             }
         }
         /// <summary>
@@ -309,6 +312,7 @@ namespace BigPondUsage
             set
             {
                 password = value;
+                if (login != null) login = new BigPondSMLogin(username, password) { useProxy = login.useProxy, proxy = login.proxy };
             }
         }
 
@@ -1184,7 +1188,7 @@ namespace BigPondUsage
                     catch (FormatException) { }
 
                     // This block repeats the time conversion above with the same input, so it
-                    // yields the same time; megabytes_reserve is never assigned and stays 0.
+                    // yields the same time.
                     try
                     {
                         char[] charSeparators = new char[] { ',' };
@@ -1214,7 +1218,14 @@ namespace BigPondUsage
                     }
                     catch (FormatException) { }
 
- 
+                    // convert off-peak (reserve)
+                    try
+                    {
+                        string_offpeak = string_offpeak.Replace(",", "");
+                        string_offpeak = string_offpeak.Replace(" MB", "");
+                        megabytes_reserve = Convert.ToDouble(string_offpeak, new System.Globalization.NumberFormatInfo());
+                    }
+                    catch (FormatException) { }
 
                     // A timed-plan row is [seconds online, MB downloaded, reserve MB].
                     double[] row = new double[3];
@@ -1565,13 +1576,12 @@ namespace BigPondUsage
 
         #region other methods
         /// <summary>
-        /// Shows the login username and password used along with the DownloadUsage() Status.
+        /// Shows the login username used along with the DownloadUsage() Status; the password is masked.
         /// </summary>
-        /// <returns>The object type, username, password and DownloadUsage status</returns>
+        /// <returns>The object type, username, masked password and DownloadUsage status</returns>
         public override string ToString()
         {
-            // The returned text includes the password in plain form.
-            return GetType().ToString() + "\r\nUsername: " + username + "\r\nPassword: " + password + "\r\nDownloadUsage() Status: " + downloadStatus.ToString();
+            return GetType().ToString() + "\r\nUsername: " + username + "\r\nPassword: ********" + "\r\nDownloadUsage() Status: " + downloadStatus.ToString();
         }
         #endregion
    }

@@ -7,7 +7,7 @@ namespace BigPondUsage
         }
     /// <summary>
     /// Percent-escapes the characters that carry meaning in a URL or form value. Null is returned
-    /// unchanged. For example, "a:b" becomes "a%3Ab", and "%3A" becomes "%253A".
+    /// unchanged. For example, "a:b" becomes "a%3Ab", "a+b c" becomes "a%2Bb%20c", and "%3A" becomes "%253A".
     /// </summary>
     public static string escape(string str)
     {
@@ -21,6 +21,9 @@ namespace BigPondUsage
             str = str.Replace("=", "%3D");
             str = str.Replace("&", "%26");
             str = str.Replace("@", "%40");
+            str = str.Replace("+", "%2B");
+            str = str.Replace(" ", "%20");
+            str = str.Replace("#", "%23");
         }
 
         return str;
