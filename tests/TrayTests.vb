@@ -5,6 +5,7 @@ Imports Xunit
 ''' <summary>
 ''' The tray icon's fetch (HandleThread, run by the timer and both Refresh items) through the ISP
 ''' stand-in: the new figures are logged and exported, a failed fetch keeps the last good ones.
+''' The stats window's redraw timer.
 ''' </summary>
 Public Class TrayTests
     Inherits DataFolderTest
@@ -44,6 +45,29 @@ Public Class TrayTests
         Assert.True(LastGood.ShowWarning)
         Assert.Equal(2, LastGood.Status)
         Assert.Equal(0, LogLength())
+    End Sub
+
+    ' A redraw that fails every time (an upload capacity of zero) stops the stats window's timer
+    ' after its message; the message boxes are closed as soon as they show.
+    <Fact>
+    Public Sub StatsWindowStopsItsTimerWhenARedrawFails()
+        UATrayIcon.Module1.ISPReturnData = Nothing
+        UATrayIcon.Module1.NewConfigurationData.RetrieveNICData = True
+        UATrayIcon.Module1.NewConfigurationData.IconNICCapacityUp = 0
+        Using Stats As New UATrayIcon.frmStats, Closer As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler Closer.Tick, Sub()
+                                        For Each Box As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                            If Box IsNot Stats Then Box.Close()
+                                        Next
+                                    End Sub
+            Stats.Show()
+            Dim Until As Date = Now.AddSeconds(3)
+            Do While Now < Until
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.False(Stats.Timer1.Enabled)
+        End Using
     End Sub
 
 End Class

@@ -576,6 +576,7 @@ Public Class frmStats
                 End If
             End If
         Catch ex As Exception
+            Timer1.Stop()
             MessageBox.Show(ex.Message, "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
