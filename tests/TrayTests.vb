@@ -47,6 +47,21 @@ Public Class TrayTests
         Assert.Equal(0, LogLength())
     End Sub
 
+    ' The timer's fetch (on a thread of its own) after a failed one: the failure's empty figures
+    ' are not kept as the last good ones.
+    <Fact>
+    Public Sub FetchAfterAFailedFetchStaysFailed()
+        UATrayIcon.Module1.ISPReturnData = New ISPReturnData With {.Status = 3}
+        UATrayIcon.Module1.NewConfigurationData.ProxyPort = "1" ' nothing listens there
+        UATrayIcon.Module1.nfiUsage.Text = ""
+        UATrayIcon.Module1.RetrieveISPStats()
+        Dim Until As Date = Now.AddSeconds(20)
+        Do Until UATrayIcon.Module1.nfiUsage.Text = "Unknown" Or Now > Until
+            Threading.Thread.Sleep(50)
+        Loop
+        Assert.Equal(3, UATrayIcon.Module1.ISPReturnData.Status)
+    End Sub
+
     ' A redraw that fails every time (an upload capacity of zero) stops the stats window's timer
     ' after its message; the message boxes are closed as soon as they show.
     <Fact>

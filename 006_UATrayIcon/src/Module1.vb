@@ -332,7 +332,7 @@ Module Module1
     End Sub
 
     Public Sub RetrieveISPStats()
-        If IsNothing(ISPReturnData) = False Then
+        If IsNothing(ISPReturnData) = False AndAlso ISPReturnData.Status <> 3 Then
             ISPReturnData.Status = 1 'Updating status.
         End If
 
