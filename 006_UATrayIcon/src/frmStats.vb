@@ -610,7 +610,7 @@ Public Class frmStats
                 DrawISPForm(b, ISPReturnData, NewConfigurationData, False)
             End If
             Me.Width = f.X
-            If NewConfigurationData.RetrieveNICData And Not NewConfigurationData.IconShowNICGraph Then
+            If NewConfigurationData.RetrieveNICData And NewConfigurationData.IconShowNICGraph Then
                 Me.Height = f.Y + pnlNICGraph.Height
                 pnlNICGraph.Top = f.Y
                 pnlNICGraph.BackgroundImage.Dispose()
