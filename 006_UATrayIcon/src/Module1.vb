@@ -416,6 +416,8 @@ Module Module1
                 If NewConfigurationData.RetrieveNICData = True Then nfiUsage.Text = Left(nfiUsage.Text & vbLf & "Down: " & Left(Format((NicUsageDown - LastNicUsageDown) / 1024, "0.00"), 4) & _
         " | Up: " & Left(Format(((NicUsageUp - LastNicUsageUp) * 2) / 1024, "0.00"), 4), 63)
                 nfiUsage.Icon = icoUA 'Set back to original
+                g.Dispose()
+                TempBitmap.Dispose()
                 Exit Sub
             End If
 

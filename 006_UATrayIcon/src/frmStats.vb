@@ -523,6 +523,7 @@ Public Class frmStats
                     ' This blanks the right edge so the new segment is not drawn over the column
                     ' left behind by the shift.
                     g.FillRectangle(TemBrush, pbxNicGraph.Width - 1, 0, 2, pbxNicGraph.Height)
+                    TemBrush.Dispose()
                     g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
                     g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
@@ -535,13 +536,13 @@ Public Class frmStats
                         End If
 
                         If down = 0 Then
-                            g.DrawLine(New Pen(Color.LightGreen), pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicDown, pbxNicGraph.Width - 2, pbxNicGraph.Height)
+                            g.DrawLine(Pens.LightGreen, pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicDown, pbxNicGraph.Width - 2, pbxNicGraph.Height)
                         ElseIf LastNicDown = 0 Then
-                            g.DrawLine(New Pen(Color.LightGreen), pbxNicGraph.Width - 3, pbxNicGraph.Height, pbxNicGraph.Width - 2, pbxNicGraph.Height - down)
+                            g.DrawLine(Pens.LightGreen, pbxNicGraph.Width - 3, pbxNicGraph.Height, pbxNicGraph.Width - 2, pbxNicGraph.Height - down)
 
                         Else
 
-                            g.DrawLine(New Pen(Color.LightGreen), pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicDown, pbxNicGraph.Width - 2, pbxNicGraph.Height - down)
+                            g.DrawLine(Pens.LightGreen, pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicDown, pbxNicGraph.Width - 2, pbxNicGraph.Height - down)
                         End If
 
 
@@ -552,12 +553,12 @@ Public Class frmStats
                             up = pbxNicGraph.Height
                         End If
                         If up = 0 Then
-                            g.DrawLine(New Pen(Color.LightCoral), pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicUp, pbxNicGraph.Width - 2, pbxNicGraph.Height)
+                            g.DrawLine(Pens.LightCoral, pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicUp, pbxNicGraph.Width - 2, pbxNicGraph.Height)
                         ElseIf LastNicUp = 0 Then
-                            g.DrawLine(New Pen(Color.LightCoral), pbxNicGraph.Width - 3, pbxNicGraph.Height, pbxNicGraph.Width - 2, pbxNicGraph.Height - up)
+                            g.DrawLine(Pens.LightCoral, pbxNicGraph.Width - 3, pbxNicGraph.Height, pbxNicGraph.Width - 2, pbxNicGraph.Height - up)
 
                         Else
-                            g.DrawLine(New Pen(Color.LightCoral), pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicUp, pbxNicGraph.Width - 2, pbxNicGraph.Height - up)
+                            g.DrawLine(Pens.LightCoral, pbxNicGraph.Width - 3, pbxNicGraph.Height - LastNicUp, pbxNicGraph.Width - 2, pbxNicGraph.Height - up)
                         End If
 
                     End If
@@ -627,6 +628,7 @@ Public Class frmStats
                 FontStyle.Regular)
             Dim cnt As Integer = g.MeasureString("D/L: 0.00 kB/s", f3, 1000, StringFormat.GenericTypographic).Width
             TextHeight = g.MeasureString("D/L: 0.00 kB/s", f3, 1000, StringFormat.GenericTypographic).Height
+            g.Dispose()
             B2.Dispose()
             f3.Dispose()
             ' The 52 matches the designer height of the graph picture box, and the 6 adds padding.
