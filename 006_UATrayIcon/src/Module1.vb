@@ -414,7 +414,7 @@ Module Module1
                 'We didn't detect any Internet connection, don't display 
                 nfiUsage.Text = "Unknown"
                 If NewConfigurationData.RetrieveNICData = True Then nfiUsage.Text = Left(nfiUsage.Text & vbLf & "Down: " & Left(Format((NicUsageDown - LastNicUsageDown) / 1024, "0.00"), 4) & _
-        " | Up: " & Left(Format(((NicUsageUp - LastNicUsageUp) * 2) / 1024, "0.00"), 4), 63)
+        " | Up: " & Left(Format(((NicUsageUp - LastNicUsageUp)) / 1024, "0.00"), 4), 63)
                 nfiUsage.Icon = icoUA 'Set back to original
                 g.Dispose()
                 TempBitmap.Dispose()
@@ -430,7 +430,7 @@ Module Module1
                     ISPReturnData.OffpeakUsageRemainingPerDayDescription, 63)
                 End If
                 If NewConfigurationData.RetrieveNICData = True Then nfiUsage.Text = Left(nfiUsage.Text & vbLf & "Down: " & Left(Format((NicUsageDown - LastNicUsageDown) / 1024, "0.00"), 4) & _
-        " | Up: " & Left(Format(((NicUsageUp - LastNicUsageUp) * 2) / 1024, "0.00"), 4), 63)
+        " | Up: " & Left(Format(((NicUsageUp - LastNicUsageUp)) / 1024, "0.00"), 4), 63)
             End If
             If ISPReturnData.OffpeakNow = False Then
                 intCurrentISPUsage = Convert.ToInt16(Math.Floor(ISPReturnData.PeakUsageValue))
