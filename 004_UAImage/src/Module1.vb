@@ -86,7 +86,9 @@ Module Module1
                     ' handle can be released before the image is saved back over the same
                     ' file.
                     Dim Filestrm As Stream = File.Open(AppDataPath & "uaimage.png", FileMode.Open, FileAccess.Read, FileShare.Read)
-                    Dim img As Image = Image.FromStream(Filestrm)
+                    Dim imgFile As Image = Image.FromStream(Filestrm)
+                    Dim img As Image = New Bitmap(imgFile)
+                    imgFile.Dispose()
                     Filestrm.Close()
 
                     Dim grfx = Graphics.FromImage(img)
