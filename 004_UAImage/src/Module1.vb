@@ -67,6 +67,9 @@ Module Module1
 
                         NicValueDown.InstanceName = NewConfigurationData.NICName
                         NicValueUp.InstanceName = NewConfigurationData.NICName
+                        ' Setting the properties checks nothing; a first sample finds a missing adapter.
+                        NicValueDown.NextSample()
+                        NicValueUp.NextSample()
 
                     Catch ex As Exception
                         ' Any failure here turns NIC logging off for this run, so the RawValue
