@@ -55,15 +55,75 @@ Public Class ConfigurationTests
     <InlineData("txtProxyPort", "80a", "Proxy")>
     Public Sub BadInputIsRefusedOnItsPage(ByVal Name As String, ByVal Value As String, ByVal Page As String)
         Field(Name).Text = Value
+        Using BoxCloser()
+            Assert.False(Window.ValidateGeneral(False))
+        End Using
+        Assert.Equal(Page, CType(Field("lstOption"), ListBox).SelectedItem)
+    End Sub
+
+    ' Closes every other window (the message boxes) as soon as it shows, until disposed.
+    Private Function BoxCloser() As Timer
         Dim Closer As New Timer With {.Interval = 300, .Enabled = True}
         AddHandler Closer.Tick, Sub()
                                     For Each Box As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                                         If Box IsNot Window Then Box.Close()
                                     Next
                                 End Sub
-        Assert.False(Window.ValidateGeneral(False))
-        Closer.Dispose()
-        Assert.Equal(Page, CType(Field("lstOption"), ListBox).SelectedItem)
+        Return Closer
+    End Function
+
+    ' A capacity box left empty is refused by the save, which returns False.
+    <Fact>
+    Public Sub EmptyCapacityIsRefusedBySave()
+        Window.txtCapacityDown.Text = ""
+        Using BoxCloser()
+            Assert.False(Window.SaveCurrentConfiguration())
+        End Using
+    End Sub
+
+    ' A save that cannot write the file leaves the changes marked unsaved for the close warning.
+    <Fact>
+    Public Sub FailedSaveKeepsChangesUnsaved()
+        Window.ChangeMade = True
+        File.Delete(GetAppDataPath() & "usageagent.cfg")
+        Directory.CreateDirectory(GetAppDataPath() & "usageagent.cfg")
+        Using BoxCloser()
+            Window.btnSave.PerformClick()
+        End Using
+        Assert.True(Window.ChangeMade)
+    End Sub
+
+    ' A web image added once the standard panel is deleted leaves the standard panel's Add on.
+    <Fact>
+    Public Sub WebImageLeavesTheStandardPanelToAdd()
+        Window.lstOption.SelectedItem = "UA Wallpaper"
+        Window.chkWallpaperEnable.Checked = True
+        Window.lstForm.SelectedIndex = 0
+        Window.btnDeleteForm.PerformClick()
+        Using Dialog As New frmAdd With {.FormParent = Window, .FormType = 1}
+            Dialog.Show()
+            Dialog.txtImageURL.Text = "http://images.example.com/cam.png" : Dialog.txtLabel.Text = "Cam"
+            Dialog.txtOpacity.Text = "1" : Dialog.txtX.Text = "0" : Dialog.txtY.Text = "0"
+            Dialog.btnOK.PerformClick()
+        End Using
+        Assert.Equal(1, Window.lstForm.Items.Count)
+        Assert.True(Window.btnAddISPForm.Enabled)
+    End Sub
+
+    ' The web image dialog: an https address stays as typed when the box loses focus, and a
+    ' position picked while the width box is empty still places the panel by its height.
+    <Fact>
+    Public Sub WebImageKeepsSecureAddressAndPlacesWithEmptyWidth()
+        Using Dialog As New frmAdd With {.FormParent = Window, .FormType = 1}
+            Dialog.Show()
+            Dialog.txtImageURL.Focus()
+            Dialog.txtImageURL.Text = "https://images.example.com/cam.png"
+            Dialog.txtLabel.Focus()
+            Assert.Equal("https://images.example.com/cam.png", Dialog.txtImageURL.Text)
+            Dialog.txtFormWidth.Text = ""
+            Dialog.cboPosition.SelectedIndex = 6 'bottom left
+            Assert.Equal((SystemInformation.WorkingArea.Height - 248).ToString, Dialog.txtY.Text)
+        End Using
     End Sub
 
 End Class

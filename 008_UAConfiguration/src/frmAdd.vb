@@ -115,8 +115,8 @@ Public Class frmAdd
             newFormData.Y = Val(txtY.Text).ToString
 
             CType(FormParent, frmConfiguration).lstForm.Items.Add(newFormData)
-            ' This runs for both form types, not only the standard panel.
-            CType(FormParent, frmConfiguration).btnAddISPForm.Enabled = False
+            ' Only the standard panel turns off its own Add button, so the list holds at most one.
+            If FormType = 0 Then CType(FormParent, frmConfiguration).btnAddISPForm.Enabled = False
 
         Else 'we are in edit mode
 
@@ -196,9 +196,8 @@ Public Class frmAdd
     ''' </summary>
     Private Sub cboPosition_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPosition.SelectedIndexChanged
 
-        ' The size boxes convert implicitly to Integer, so they must hold whole-number text when a
-        ' position is chosen.
-        Dim formWidth As Integer = txtFormWidth.Text, formHeight As Integer = txtFormHeight.Text
+        ' Val reads the size boxes, so an empty or non-numeric box counts as 0.
+        Dim formWidth As Integer = Val(txtFormWidth.Text), formHeight As Integer = Val(txtFormHeight.Text)
 
         If FormType = 1 And chkShowLabel.Checked = True Then 'web image
             ' Leaves room for the label strip. For example, height 248 becomes 263, and bottom
@@ -241,7 +240,7 @@ Public Class frmAdd
 
     Private Sub txtImageURL_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtImageURL.LostFocus
 
-        If txtImageURL.Text.StartsWith("http://") = False Then
+        If txtImageURL.Text.StartsWith("http://") = False And txtImageURL.Text.StartsWith("https://") = False Then
             txtImageURL.Text = "http://" & txtImageURL.Text
         End If
 

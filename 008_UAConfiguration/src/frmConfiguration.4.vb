@@ -324,8 +324,10 @@ Partial Public Class frmConfiguration
         frmAboutDialog.ShowDialog()
     End Sub
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        If SaveCurrentConfiguration() = True Then MessageBox.Show("Configuration Saved!", "Usage Agent Configuration", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        ChangeMade = False
+        If SaveCurrentConfiguration() = True Then
+            MessageBox.Show("Configuration Saved!", "Usage Agent Configuration", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ChangeMade = False
+        End If
     End Sub
     ''' <summary>
     ''' This closes the window. It warns about unsaved changes, offers to validate the ISP

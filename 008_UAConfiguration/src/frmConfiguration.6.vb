@@ -613,9 +613,7 @@ Partial Public Class frmConfiguration
 
         '*** Configuration : Display ***
         NewConfigurationData.Font = cboFont.Text
-        ' CInt throws on text that is not a number, such as an empty box. The exception leaves
-        ' this function instead of returning False, so these boxes must hold numbers before
-        ' saving. "10.5" rounds to 10.
+        ' The size list holds whole numbers only, so CInt always gets a number here.
         NewConfigurationData.FontSize = CInt(cboFontSize.Text)
         ' Percent becomes a fraction, so "85" is stored as "0.85". ToString uses the current
         ' culture, so a comma-decimal culture stores "0,85".
@@ -638,6 +636,16 @@ Partial Public Class frmConfiguration
         NewConfigurationData.IconStatsShowStartup = chkStatsShowStartup.Checked
         NewConfigurationData.IconShowNICGraph = chkShowNICGraph.Checked
         NewConfigurationData.IconStatsTopmost = chkTopMost.Checked
+        ' A position or capacity box that holds no number stops the save with False, before CInt
+        ' could throw on it.
+        For Each Box As TextBox In New TextBox() {txtXPos, txtYPos, txtCapacityDown, txtCapacityUp}
+            If Not IsNumeric(Box.Text) Then
+                MessageBox.Show("Valid Number Required", "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                lstOption.SelectedItem = "UA Icon"
+                Box.Focus()
+                Exit Function
+            End If
+        Next
         NewConfigurationData.IconStartX = CInt(txtXPos.Text)
         NewConfigurationData.IconStartY = CInt(txtYPos.Text)
         NewConfigurationData.IconNICCapacityDown = CInt(txtCapacityDown.Text)
