@@ -24,8 +24,8 @@ Public Class frmColourValue
                 txtPercentage.Focus()
                 Exit Sub
             End If
-            ' Only new entries are checked for duplicates, so an edit can keep its own percentage.
-            If EditFlag = False Then
+            ' An edit that keeps its own percentage skips the duplicate check.
+            If EditFlag = False OrElse Val(txtPercentage.Text) <> CType(FormParent, frmConfiguration).lstUsageColourValue.SelectedItem.Percentage Then
                 ' FormParent must be a frmConfiguration; any other form fails the cast and the
                 ' Catch below shows the message.
                 For Each UsageColourValue As UA.UsageColourValue In CType(FormParent, frmConfiguration).lstUsageColourValue.Items
@@ -53,7 +53,7 @@ Public Class frmColourValue
                     End If
                 Next
                 CType(FormParent, frmConfiguration).lstUsageColourValue.Items.Insert(Index, New UA.UsageColourValue(txtPercentage.Text, ColourValue))
-                CType(FormParent, frmConfiguration).lstUsageColourValue.SelectedIndex = CType(FormParent, frmConfiguration).lstUsageColourValue.Items.Count - 1
+                CType(FormParent, frmConfiguration).lstUsageColourValue.SelectedIndex = Index
             Else
                 ' Replaces the selected entry in place, without re-sorting.
                 CType(FormParent, frmConfiguration).lstUsageColourValue.Items(CType(FormParent, frmConfiguration).lstUsageColourValue.SelectedIndex) = New UA.UsageColourValue(txtPercentage.Text, ColourValue)

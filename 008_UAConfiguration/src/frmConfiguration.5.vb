@@ -58,16 +58,16 @@ Partial Public Class frmConfiguration
                 End If
             End If
             If cboOffpeakAvailable.Text = "Yes" Then
-                ' Hours must fall from 0 to under 24. The range is checked on the raw entry, which
-                ' is then rounded to a whole hour.
-                If (txtOffpeakStartHour.Text = "") Or (Val(txtOffpeakStartHour.Text) < 0) Or (Val(txtOffpeakStartHour.Text) >= 24) Then
+                ' Hours must fall from 0 to under 24. The upper bound is checked on the entry
+                ' rounded to a whole hour, as it is kept.
+                If (txtOffpeakStartHour.Text = "") Or (Val(txtOffpeakStartHour.Text) < 0) Or (CInt(Val(txtOffpeakStartHour.Text)) >= 24) Then
                     MessageBox.Show("Valid Offpeak Start Time Required", "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     lstOption.SelectedItem = "ISP Plan"
                     txtOffpeakStartHour.Focus()
                     Exit Function
                 End If
                 txtOffpeakStartHour.Text = CInt(Val(txtOffpeakStartHour.Text)).ToString
-                If txtOffpeakEndHour.Text = "" Or Val(txtOffpeakEndHour.Text) < 0 Or Val(txtOffpeakEndHour.Text) >= 24 Then
+                If txtOffpeakEndHour.Text = "" Or Val(txtOffpeakEndHour.Text) < 0 Or CInt(Val(txtOffpeakEndHour.Text)) >= 24 Then
                     MessageBox.Show("Valid Offpeak End Time Required", "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     lstOption.SelectedItem = "ISP Plan"
                     txtOffpeakEndHour.Focus()
@@ -446,6 +446,7 @@ Partial Public Class frmConfiguration
             ' are not reused.
             If CType(lstForm.SelectedItem, UA.WallpaperFormData).FormType = WallpaperFormType.ImageForm Then
                 If Not ValidateGeneral() Then
+                    objfrmAdd.Dispose()
                     Exit Sub
                 Else
                     objfrmAdd.FormType = 0
