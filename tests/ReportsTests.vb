@@ -23,6 +23,18 @@ Public Class ReportsTests
         End Using
     End Sub
 
+    ' Answers Yes to each message box the action shows.
+    Private Shared Sub Answer(ByVal Action As Action)
+        Dim Answerer As New Timer With {.Interval = 300, .Enabled = True}
+        AddHandler Answerer.Tick, Sub()
+                                      For Each Box As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                          If Box.Modal Then Box.DialogResult = DialogResult.Yes
+                                      Next
+                                  End Sub
+        Action()
+        Answerer.Dispose()
+    End Sub
+
     Private Shared Function Cells(ByVal Grid As DataGridView, ByVal RowIndex As Integer, ParamArray Columns() As Integer) As String()
         Return Columns.Select(Function(c) CStr(Grid.Rows(RowIndex).Cells(c).Value)).ToArray()
     End Function
@@ -57,6 +69,27 @@ Public Class ReportsTests
             Assert.Equal({Format(New Date(2026, 11, 1), "MMM yyyy"), "180 MB", "1.00 MB", "2.00 MB"}, Cells(Reports.dgvMonthly, 1, 0, 1, 3, 7))
             Assert.Equal({"Totals", "210 MB", "1.50 MB", "2.00 MB"}, Cells(Reports.dgvMonthly, 3, 0, 1, 3, 7))
         End Using
+    End Sub
+
+    ' The logger goes on writing while the reports are open.
+    <Fact>
+    Public Sub DeleteAndDailyTabFollowRecordsLoggedAfterTheFormOpened()
+        SaveConfiguration(New ConfigurationData, True, 0, 0)
+        Log(20261127, 10, 100, 1000)
+        Log(20261128, 3, 150, 3048)
+        Log(20261128, 12, 180, 4072)
+
+        Using Reports As New UAReports.frmReports
+            Reports.Show()
+            Log(20261129, 1, 200, 4584)
+            Reports.dgvDetailed.CurrentCell = Reports.dgvDetailed.Rows(1).Cells(2)
+            Assert.Equal("150 MB", Reports.dgvDetailed.CurrentCell.Value)
+            Answer(AddressOf Reports.btnDelete.PerformClick)
+            Answer(Sub() Reports.TabControl1.SelectedIndex = 1)
+            Assert.Equal({Format(New Date(2026, 11, 29), ""), "20 MB"}, Cells(Reports.dgvDaily, 0, 0, 1))
+        End Using
+        Dim Logged As Byte() = File.ReadAllBytes(GetAppDataPath() & "usageagent.log")
+        Assert.Equal({100.0F, 180.0F, 200.0F}, {0, 54, 108}.Select(Function(Start) BitConverter.ToSingle(Logged, Start + 14)))
     End Sub
 
 End Class

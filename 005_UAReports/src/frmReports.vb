@@ -22,9 +22,8 @@ Public Class frmReports
     ''' </summary>
     Private LogDateArray As New ArrayList
     ''' <summary>
-    ''' For each detail row of dgvDetailed, in the same order, the record's position counted from
-    ''' the end of the file, where 1 is the last record. Edit and delete turn it back into a byte
-    ''' offset as Length - 54 * RowId.
+    ''' For each detail row of dgvDetailed, in the same order, the byte offset of the record from
+    ''' the start of the file, so records appended since the grid was filled do not move it.
     ''' </summary>
     Private RowId As New ArrayList
     Private NewConfigurationData As New UA.ConfigurationData
@@ -87,6 +86,8 @@ Public Class frmReports
             If TabControl1.SelectedIndex = 1 Then
                 dgvDaily.Rows.Clear()
                 Application.DoEvents()
+                ' Dates logged since the form loaded are read in too.
+                GetUniqueLogDate()
                 ' One slot per entry of LogDateArray, so index i matches the date BinarySearch
                 ' finds below. The Last* strings stay empty until the newest record of that date
                 ' is read.
@@ -297,6 +298,7 @@ Public Class frmReports
 
                 dgvMonthly.Rows.Clear()
                 Application.DoEvents()
+                GetUniqueLogDate()
                 ' Month keys are the yyyyMM prefix of each date. Since LogDateArray is ascending,
                 ' MonthArray comes out ascending and unique, as BinarySearch needs.
                 Dim MonthArray As New ArrayList
@@ -547,8 +549,7 @@ Public Class frmReports
             Do While filestr.Position >= 0
 
                 Datetxt = LogReader.ReadInt32() 'Get Date
-                ' rowcount numbers every record passed, with 1 for the last in the file. It
-                ' becomes the RowId of matching rows.
+                ' rowcount numbers every record passed, with 1 for the last in the file.
                 rowcount = rowcount + 1
 
                 If Datetxt = SelectedDate Then
@@ -572,7 +573,7 @@ Public Class frmReports
                     DownloadNIC = LogReader.ReadSingle()
                     UploadNIC = LogReader.ReadSingle()
 
-                    RowId.Add(rowcount)
+                    RowId.Add(filestr.Position - 54)
                     row(0) = Format(CurrentHour, "00") & ":" & Format(CurrentMinute, "00") & ":" & Format(CurrentSeconds, "00")
                     row(1) = Format(DailyTotalHour, "00") & ":" & Format(DailyTotalMinute, "00") & ":" & Format(DailyTotalSecond, "00")
 
@@ -1015,6 +1016,9 @@ Public Class frmReports
 
             If cboDate.Items.Count > 0 Then
                 cboDate.SelectedIndex = 0
+            Else
+                ' No record is left, so none stays on show to be edited or deleted.
+                dgvDetailed.Rows.Clear()
             End If
 
 
@@ -1028,8 +1032,8 @@ Public Class frmReports
 
     Private Sub dgvDetailed_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvDetailed.SelectionChanged
         If dgvDetailed.SelectedCells.Count > 0 Then
-            ' Delete is allowed only above the last three rows.
-            If dgvDetailed.SelectedCells(0).RowIndex >= 0 And dgvDetailed.SelectedCells(0).RowIndex < dgvDetailed.Rows.Count - 3 Then
+            ' Delete is allowed only on the record rows, above the baseline, blank and totals rows.
+            If dgvDetailed.SelectedCells(0).RowIndex >= 0 And dgvDetailed.SelectedCells(0).RowIndex < RowId.Count Then
                 btnDelete.Enabled = True
             Else
                 btnDelete.Enabled = False
@@ -1049,7 +1053,7 @@ Public Class frmReports
             ' When UnixDetected returns True, the SelectionChanged rule is checked again here.
             If UnixDetected() = True Then
                 If dgvDetailed.SelectedCells.Count > 0 Then
-                    If dgvDetailed.SelectedCells(0).RowIndex >= 0 And dgvDetailed.SelectedCells(0).RowIndex < dgvDetailed.Rows.Count - 3 Then
+                    If dgvDetailed.SelectedCells(0).RowIndex >= 0 And dgvDetailed.SelectedCells(0).RowIndex < RowId.Count Then
 
                     Else
                         Exit Sub
@@ -1082,9 +1086,8 @@ Public Class frmReports
                 Dim LogWriter As New System.IO.BinaryWriter(filestrTemp)
 
                 ' This is the byte offset of the record. Example: 10 records (540 bytes) and
-                ' LogRowId 3 give 378, so bytes 0 to 377 are copied, 378 to 431 skipped and 432 to
-                ' 539 copied.
-                Dim RowToCopy As Integer = filestr.Length - (54 * LogRowId)
+                ' LogRowId 378 copy bytes 0 to 377, skip 378 to 431 and copy 432 to 539.
+                Dim RowToCopy As Integer = LogRowId
                 LogWriter.Write(LogReader.ReadBytes(RowToCopy))
 
                 filestr.Seek(54, IO.SeekOrigin.Current)
@@ -1175,7 +1178,7 @@ Public Class frmReports
             Dim LogWriter As New System.IO.BinaryWriter(filestr)
             ' This is the record start. Adding 14 skips the date, the time bytes and the Int32 to
             ' reach the four ISP Singles.
-            filestr.Seek(-54 * LogRowId, IO.SeekOrigin.End)
+            filestr.Seek(LogRowId, IO.SeekOrigin.Begin)
             filestr.Seek(14, IO.SeekOrigin.Current) 'Skip to date, get usage
 
             LogWriter.Write(DownloadMB)
