@@ -53,6 +53,13 @@ Public Class WallpaperTests
         WebPanel.Label = "Cam"
         WebPanel.URL = "http://images.example.com/cam.png?w=160&h=120"
         Settings.WallpaperFormList.Add(WebPanel)
+        Dim LowPanel As WallpaperFormData = Panel(1, "300", "20")
+        LowPanel.Width = "84"
+        LowPanel.Height = "64"
+        LowPanel.ShowLabel = True
+        LowPanel.Label = "Low"
+        LowPanel.URL = "http://images.example.com/cam.png?w=40&h=50"
+        Settings.WallpaperFormList.Add(LowPanel)
         SaveConfiguration(Settings, True, 0, 0)
         Using Source As New Bitmap(200, 150)
             Graphics.FromImage(Source).Clear(Color.Orange)
@@ -80,6 +87,9 @@ Public Class WallpaperTests
             Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(252, 217).ToArgb())
             Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(331, 276).ToArgb())
             Assert.Equal(Color.Orange.ToArgb(), Wallpaper.GetPixel(332, 277).ToArgb())
+            ' The 40x50 image sits in the middle of its frame, which starts under the caption.
+            Assert.Equal(Color.Orange.ToArgb(), Wallpaper.GetPixel(360, 34).ToArgb())
+            Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(360, 45).ToArgb())
         End Using
     End Sub
 

@@ -134,7 +134,7 @@ Module Module1
                 For Each Scr As Screen In Screen.AllScreens
 
                     If Scr.Bounds.Width > ScreenWidth Then
-                        ScreenWidth = Scr.WorkingArea.Width
+                        ScreenWidth = Scr.Bounds.Width
                     End If
 
                     If Scr.Bounds.Height > ScreenHeight Then
@@ -299,20 +299,20 @@ Module Module1
                 If WallpaperStyle = 0 Then
 
                     'Centre wallpaper
-                    NewKey.SetValue("WallpaperStyle", "2")
+                    NewKey.SetValue("WallpaperStyle", "0")
                     NewKey.SetValue("TileWallpaper", "0")
 
                 ElseIf WallpaperStyle = 1 Then
 
                     'Tile wallpaper
-                    NewKey.SetValue("WallpaperStyle", "1")
-                    NewKey.SetValue("TileWallpaper", "0")
+                    NewKey.SetValue("WallpaperStyle", "0")
+                    NewKey.SetValue("TileWallpaper", "1")
 
                 ElseIf WallpaperStyle = 2 Then
 
                     'Stretch wallpaper
-                    NewKey.SetValue("WallpaperStyle", "1")
-                    NewKey.SetValue("TileWallpaper", "1")
+                    NewKey.SetValue("WallpaperStyle", "2")
+                    NewKey.SetValue("TileWallpaper", "0")
 
                 End If
 
@@ -392,9 +392,13 @@ Module Module1
         'Draw the background of the image area
         If FormData.ShowBackground = True Then DrawRoundedRectangle(NewBitmapGraphics, 0, OffsetY, CInt(FormData.Width) - 1, CInt(FormData.Height) - 1, Color.FromArgb(FormData.BackColour), True, True)
         Dim WebClientHandle As New System.Net.WebClient
+        Dim WebStream As Stream = Nothing
         Try
 
-            Dim SourceBitmap As Bitmap = New Bitmap(WebClientHandle.OpenRead(FormData.URL))
+            ' The bitmap reads from the response stream until it is disposed; closing the stream then
+            ' releases the connection for the next panel.
+            WebStream = WebClientHandle.OpenRead(FormData.URL)
+            Dim SourceBitmap As Bitmap = New Bitmap(WebStream)
             WebClientHandle.Dispose()
 
             NewBitmapGraphics.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
@@ -470,11 +474,12 @@ Module Module1
 
             'Define the offset bitmap location
             Dim OffsetY2 As Integer
-            ' With a caption, a source taller than the frame puts the frame at 15 + 2 = 17.
+            ' The frame starts under the caption: with one, a source taller than the frame puts the
+            ' frame at 15 + 2 = 17.
             If FormData.Height - BorderWidth < SourceBitmap.Height Then
                 OffsetY2 = CInt(OffsetY + (BorderWidth / 2))
             Else
-                OffsetY2 = CInt(0 + ((FormData.Height - BorderWidth - SourceBitmap.Height) / 2))
+                OffsetY2 = CInt(OffsetY + ((FormData.Height - BorderWidth - SourceBitmap.Height) / 2))
             End If
 
             Dim ImageTargetFrame As New Rectangle(OffsetX, OffsetY2, CInt(FormData.Width - BorderWidth), CInt(FormData.Height - BorderWidth))
@@ -484,6 +489,7 @@ Module Module1
 
             'Dispose of sourcebitmap
             SourceBitmap.Dispose()
+            WebStream.Close()
 
         Catch ex As Exception
 
@@ -527,6 +533,7 @@ Module Module1
 
             ' Releases the client when OpenRead failed before the earlier Dispose was reached.
             If (WebClientHandle Is Nothing) = False Then WebClientHandle.Dispose()
+            If WebStream IsNot Nothing Then WebStream.Close()
 
         End Try
 
@@ -563,7 +570,9 @@ Module Module1
         If WindowHandle > 0 Then
             'Something has focus
             GetWindowRect(WindowHandle, WindowBounds)
-            If Screen.PrimaryScreen.Bounds.Width = WindowBounds.Right - WindowBounds.Left AndAlso Screen.PrimaryScreen.Bounds.Height = WindowBounds.Bottom - WindowBounds.Top Then
+            ' GetWindowRect fills left, top, right and bottom, which the Rectangle holds as X, Y,
+            ' Width and Height.
+            If Screen.PrimaryScreen.Bounds.Width = WindowBounds.Width - WindowBounds.X AndAlso Screen.PrimaryScreen.Bounds.Height = WindowBounds.Height - WindowBounds.Y Then
                 'The active window covers the whole screen
                 Return True
             Else
