@@ -1019,6 +1019,7 @@ Public Class frmReports
             Else
                 ' No record is left, so none stays on show to be edited or deleted.
                 dgvDetailed.Rows.Clear()
+                btnDelete.Enabled = False
             End If
 
 
