@@ -24,4 +24,21 @@ Public Class MemberSiteFetcherTests
         Assert.Contains(message, ret.ErrorMessage)
     End Sub
 
+    ' The Basic credentials go inside TLS: the proxy is first asked for a tunnel to the https port.
+    <Fact>
+    Public Sub BettaMomentumSignsOnThroughATunnel()
+        Dim proxy As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        proxy.Start()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("bettamomentum")
+        cfg.ProxyPort = CType(proxy.LocalEndpoint, Net.IPEndPoint).Port.ToString
+        Dim fetch = Threading.Tasks.Task.Run(Function() New ISPData(cfg).ISPReturnData)
+        Dim accept = proxy.AcceptTcpClientAsync()
+        Assert.True(accept.Wait(30000))
+        Using client As Net.Sockets.TcpClient = accept.Result, reader As New IO.StreamReader(client.GetStream())
+            Assert.StartsWith("CONNECT tarka.momentuminternet.com.au:443 ", reader.ReadLine())
+        End Using
+        proxy.Stop()
+        Assert.True(fetch.Wait(30000))
+    End Sub
+
 End Class

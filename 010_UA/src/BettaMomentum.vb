@@ -6,16 +6,16 @@ Public Class BettaMomentum
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             Dim Cache As New System.Net.CredentialCache
-            Cache.Add(New Uri("http://tarka.momentuminternet.com.au/custdata/"), "Basic", New System.Net.NetworkCredential(ConfigurationData.Username, ConfigurationData.Password))
+            Cache.Add(New Uri("https://tarka.momentuminternet.com.au/custdata/"), "Basic", New System.Net.NetworkCredential(ConfigurationData.Username, ConfigurationData.Password))
 
-            Dim RecvData As String = ISPGet("http://tarka.momentuminternet.com.au/custdata/login.php3", CookieContainer, Cache, "")
+            Dim RecvData As String = ISPGet("https://tarka.momentuminternet.com.au/custdata/login.php3", CookieContainer, Cache, "")
             Dim LoginID As String = ExtractText(RecvData, "dialin-usage.php3?login_id", 0, "=", """", 1)
             If LoginID = "" Then
                 ISPReturnData.ErrorMessage = "Couldn't determine Login ID"
                 Exit Sub
             End If
 
-            RecvData = ISPGet("http://tarka.momentuminternet.com.au/custdata/time-block-list.php3?login_id=" & LoginID, CookieContainer, Cache, "")
+            RecvData = ISPGet("https://tarka.momentuminternet.com.au/custdata/time-block-list.php3?login_id=" & LoginID, CookieContainer, Cache, "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", RecvData, False, System.Text.Encoding.ASCII)
             ISPReturnData.OffpeakDownload = ExtractText(RecvData, "End of period:", 0, "<BR>", "MB", 1)
             ISPReturnData.PeakDownload = ExtractText(RecvData, "End of period:", 0, "<BR>", "MB", 2)

@@ -237,7 +237,7 @@ Partial Public Module Module1
         {"AAPT New", "https://www.aapt.com.au/"}, _
         {"Adam", "https://members.adam.com.au/"}, _
         {"Amnet", "https://myaccount.amnet.com.au/"}, _
-        {"BettaMomentum", "http://tarka.momentuminternet.com.au/custdata/"}, _
+        {"BettaMomentum", "https://tarka.momentuminternet.com.au/custdata/"}, _
         {"Blitz", "https://members.blitzip.com.au/"}, _
         {"Cirrus", "https://cms.cirruscomms.com.au/custdata/"}, _
         {"ComCen", "https://lounge.comcen.com.au/"}, _
