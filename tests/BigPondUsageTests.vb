@@ -50,7 +50,7 @@ Public Class BigPondUsageTests
         Assert.IsType(Of UserNamePasswordException)(ex.InnerException)
 
         ' The right password, given afterwards, is the one the next sign-on uses.
-        usage.Password = "bp-pass"
+        usage.Password = CStr(ISPTests.Accounts()("telstra")("password"))
         usage.DownloadUsage()
         Assert.Equal(3642.6, usage.CurrentUsage, 2)
     End Sub

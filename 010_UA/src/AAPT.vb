@@ -11,7 +11,7 @@ Public Class AAPT
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             ' Sign-in and usage come from one request with the credentials in the query string.
-            Dim Response As String = ISPGet("https://usagemeter.aapt.com.au/usage.xml?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
+            Dim Response As String = ISPGet("https://usagemeter.aapt.com.au/usage.xml?username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password), CookieContainer, Net.CredentialCache.DefaultCredentials, "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
 
             ' A rejected login answers with an error element instead of the figures.

@@ -6,7 +6,7 @@ Public Class Blitz
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim PostData As String = "edit[name]=" & ConfigurationData.Username & "&edit[pass]=" & ConfigurationData.Password
+            Dim PostData As String = "edit[name]=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&edit[pass]=" & Net.WebUtility.UrlEncode(ConfigurationData.Password)
             Dim RecvData As String = ISPPost("https://members.blitzip.com.au/user/login?destination=blog%2F1", PostData, CookieContainer, System.Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
 
             If RecvData.Contains("Incorrect username or password") Then

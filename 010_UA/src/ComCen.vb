@@ -16,7 +16,7 @@ Public Class ComCen
             ' early.
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Page As String = ISPGet("https://lounge.comcen.com.au/dump/services.stats.usage.php?username=" + ConfigurationData.Username + "&password=" + ConfigurationData.Password + "&connectionType=" + ConfigurationData.ISPConnectionType + "&serviceNumber=" + ConfigurationData.ISPServiceNo, CookieContainer, CredentialCache.DefaultCredentials, "")
+            Dim Page As String = ISPGet("https://lounge.comcen.com.au/dump/services.stats.usage.php?username=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + "&password=" + Net.WebUtility.UrlEncode(ConfigurationData.Password) + "&connectionType=" + ConfigurationData.ISPConnectionType + "&serviceNumber=" + ConfigurationData.ISPServiceNo, CookieContainer, CredentialCache.DefaultCredentials, "")
 
             ' The debug copy is overwritten on each run, and ASCII encoding turns any non-ASCII
             ' characters into '?'.

@@ -10,7 +10,7 @@ Public Class EFTel
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Response As String = ISPPost("https://toolbox.eftel.com.au/usage.php", "username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&action=usage", CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
+            Dim Response As String = ISPPost("https://toolbox.eftel.com.au/usage.php", "username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&action=usage", CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
             If Response.Contains("Authentication failed") Then
                 ISPReturnData.ErrorMessage = "Login Failed"

@@ -13,7 +13,7 @@ Public Class Internode
             SetRolloverDate(ConfigurationData, Me.ISPReturnData)
 
             Dim strData As String
-            strData = "username=" + ConfigurationData.Username + "&password=" + ConfigurationData.Password
+            strData = "username=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + "&password=" + Net.WebUtility.UrlEncode(ConfigurationData.Password)
             Dim strResults As String
             strResults = ISPPost("https://customer-webtools-api.internode.on.net/cgi-bin/padsl-usage", strData, Me.CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
 

@@ -10,7 +10,7 @@ Public Class Netspace
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Response As String = ISPPost("https://usage.netspace.net.au/usage-meter/adslusage", "username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&version=2", CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
+            Dim Response As String = ISPPost("https://usage.netspace.net.au/usage-meter/adslusage", "username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&version=2", CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
 
             If Response.Contains("Authentication Failed") Then

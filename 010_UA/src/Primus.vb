@@ -34,7 +34,7 @@ Public Class Primus
             ' This is the local UTC offset in minutes less 60, taken at the date in
             ' AptTimeMachine. At UTC+10 it is 600 - 60 = 540, which is posted as "-540".
             TimeOffsetHours = CInt(TimeZone.CurrentTimeZone.GetUtcOffset(AptTimeMachine).TotalMinutes - 60).ToString
-            PostData = "Username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&submit=Login&URL=&timezoneoffset=-" & TimeOffsetHours
+            PostData = "Username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&submit=Login&URL=&timezoneoffset=-" & TimeOffsetHours
             Response = ISPPost(VerifyUrl, PostData, CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "") 'Posts login, and stores response and any cookies.
             ' A failed sign-in returns the login form again, so finding its heading means the
             ' credentials were rejected.

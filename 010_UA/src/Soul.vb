@@ -15,7 +15,7 @@ Public Class Soul
             SetRolloverDate(ConfigurationData, ISPReturnData) 'Sets the rollover date.
             ' Sign-in and usage come from one request with the credentials in the query string, so
             ' no earlier page or cookie is needed.
-            Response = ISPGet(UsageUrl & ConfigurationData.Username & "&domain=mysoul.com.au&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "") 'Gets page using cookies stored in cookie container.
+            Response = ISPGet(UsageUrl & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&domain=mysoul.com.au&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password), CookieContainer, Net.CredentialCache.DefaultCredentials, "") 'Gets page using cookies stored in cookie container.
             If DebugISP Then My.Computer.FileSystem.WriteAllText(UA.GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
             If InStr(Response, "Incorrect password") > 0 Or InStr(Response, "User not found") > 0 Then
                 ISPReturnData.ErrorMessage = "Login Failed"

@@ -26,7 +26,7 @@ Public Class Spin
 
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData) 'Sets the rollover date.
-            Response = ISPGet("https://my.spin.net.au/dump/services.stats.usage.php?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&connectionType=" & ConfigurationData.ISPConnectionType & "&serviceNumber=" & ConfigurationData.ISPServiceNo, CookieContainer, Net.CredentialCache.DefaultCredentials, "") 'Gets page using cookies stored in cookie container.
+            Response = ISPGet("https://my.spin.net.au/dump/services.stats.usage.php?username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&connectionType=" & ConfigurationData.ISPConnectionType & "&serviceNumber=" & ConfigurationData.ISPServiceNo, CookieContainer, Net.CredentialCache.DefaultCredentials, "") 'Gets page using cookies stored in cookie container.
             If DebugISP Then My.Computer.FileSystem.WriteAllText(UA.GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
             If InStr(Response, "Invalid Username/password") > 0 Then
                 ISPReturnData.ErrorMessage = "Login Failed"

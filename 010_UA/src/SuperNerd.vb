@@ -18,7 +18,7 @@ Public Class SuperNerd
             ' RolloverDate.
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim strPostData As String = "username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&login=Enter&my_account_login="
+            Dim strPostData As String = "username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&login=Enter&my_account_login="
             Dim strResponse As String = ISPPost("https://www.supernerd.com.au/index2.cfm?action=members&type=account", strPostData, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded")
 
             ' A failed login is recognised only by this text on the page; anything else is taken

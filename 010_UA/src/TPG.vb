@@ -13,7 +13,7 @@ Public Class TPG
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             ' The account name field is check_username, not username.
-            Dim strPostData As String = "check_username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&Submit=GO%21"
+            Dim strPostData As String = "check_username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&Submit=GO%21"
             Dim strResponse As String = ISPPost("https://cyberstore.tpg.com.au/your_account/index.php", strPostData, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded")
 
             ' A failed login is recognised only by this exact message; any other page is taken as

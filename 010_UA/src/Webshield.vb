@@ -12,7 +12,7 @@ Public Class Webshield
 
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim HTML As String = ISPGet("https://custusage.webshield.net.au/?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password & "&format=csv", CookieContainer, Net.CredentialCache.DefaultCredentials, "")
+            Dim HTML As String = ISPGet("https://custusage.webshield.net.au/?username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&format=csv", CookieContainer, Net.CredentialCache.DefaultCredentials, "")
 
             If DebugISP Then
                 My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", HTML, False, System.Text.Encoding.ASCII)

@@ -12,7 +12,7 @@ Public Class Westnet
 
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Downloaded As String = ISPGet("https://secure1.wn.com.au//webservices/customer/ADSLUsage/adslxmlusage.asmx/getUsage?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
+            Dim Downloaded As String = ISPGet("https://secure1.wn.com.au//webservices/customer/ADSLUsage/adslxmlusage.asmx/getUsage?username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password), CookieContainer, Net.CredentialCache.DefaultCredentials, "")
             If DebugISP Then
                 My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Downloaded, False, System.Text.Encoding.ASCII)
             End If

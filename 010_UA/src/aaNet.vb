@@ -11,7 +11,7 @@ Public Class aaNet
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             ' The sign-in sets the session cookie that the usage page needs.
-            Dim Response As String = ISPPost("https://members.aanet.com.au/login.php", "username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
+            Dim Response As String = ISPPost("https://members.aanet.com.au/login.php", "username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password), CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             If Response.Contains("Login incorrect") Then
                 ISPReturnData.ErrorMessage = "Login Failed"
                 Exit Sub

@@ -30,8 +30,8 @@ Public Class amnet
             tmpstr = "__EVENTTARGET=&__EVENTARGUMENT=" & _
                 "&__VIEWSTATE=" & ViewState & _
                 "&ctl00%24MemberToolsContent%24HiddenField_Redirect=" & _
-                "&ctl00%24MemberToolsContent%24txtUsername=" + ConfigurationData.Username + _
-                "&ctl00%24MemberToolsContent%24txtPassword=" + ConfigurationData.Password + _
+                "&ctl00%24MemberToolsContent%24txtUsername=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + _
+                "&ctl00%24MemberToolsContent%24txtPassword=" + Net.WebUtility.UrlEncode(ConfigurationData.Password) + _
                 "&ctl00%24MemberToolsContent%24btnLogin=Login"
 
             ' The same CookieContainer carries the logged-in session to the usage and logoff

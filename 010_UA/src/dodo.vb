@@ -18,9 +18,9 @@ Public Class dodo
             Dim Excess As Double
             Dim PeakUsage As Integer
             Dim OffpeakUsage As Integer
-            ' Fields are joined unescaped. The imageField2 coordinates stand in for the
-            ' image-button click that a browser sends with the form.
-            Dim LoginString As String = "txtUserID=" & ConfigurationData.Username & "&txtUserPWD=" & ConfigurationData.Password & "&imageField2.x=34&imageField2.y=13"
+            ' The user ID and password are form-encoded. The imageField2 coordinates stand in
+            ' for the image-button click that a browser sends with the form.
+            Dim LoginString As String = "txtUserID=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&txtUserPWD=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&imageField2.x=34&imageField2.y=13"
             Dim LoginResult As String = ISPPost("https://secure.dodo.com.au/DodoAccountManagement/Login/Login.aspx", LoginString, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
 
             ' Only this text marks failure. Any other response goes on to fetch the usage page.

@@ -15,7 +15,7 @@ Public Class exetel
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
-            Dim Response As String = ISPGet(strMeterURL & "?username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password, CookieContainer, Net.CredentialCache.DefaultCredentials, "")
+            Dim Response As String = ISPGet(strMeterURL & "?username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password), CookieContainer, Net.CredentialCache.DefaultCredentials, "")
             If DebugISP Then My.Computer.FileSystem.WriteAllText(GetAppDataPath() & "debug.htm", Response, False, System.Text.Encoding.ASCII)
 
             ' Checked before LoadXml, as the failure answer is not the usage XML.

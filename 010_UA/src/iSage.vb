@@ -13,7 +13,7 @@ Public Class iSage
             SetRolloverDate(ConfigurationData, Me.ISPReturnData)
 
             Dim strData As String
-            strData = "user_name=" + ConfigurationData.Username + "&password=" + ConfigurationData.Password + "&submit=Login"
+            strData = "user_name=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + "&password=" + Net.WebUtility.UrlEncode(ConfigurationData.Password) + "&submit=Login"
             Dim strResults As String
             ' The login response is discarded. The session lives in CookieContainer, and the next
             ' page shows whether login worked.

@@ -13,7 +13,7 @@ Public Class iiNet
             SetRolloverDate(ConfigurationData, Me.ISPReturnData)
 
             Dim strResults As String
-            strResults = ISPGet("https://toolbox.iinet.net.au/cgi-bin/new/volume_usage_xml.cgi?username=" + ConfigurationData.Username + "&action=login&password=" + ConfigurationData.Password, Me.CookieContainer, CredentialCache.DefaultCredentials, "")
+            strResults = ISPGet("https://toolbox.iinet.net.au/cgi-bin/new/volume_usage_xml.cgi?username=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + "&action=login&password=" + Net.WebUtility.UrlEncode(ConfigurationData.Password), Me.CookieContainer, CredentialCache.DefaultCredentials, "")
 
             ' A failed login shows up as this text in the response. Returning here leaves the
             ' usage fields unread and adds no graph or text items.

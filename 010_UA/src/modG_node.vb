@@ -18,7 +18,7 @@ Public Class G_node
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             ' Login 
-            Dim strTemp = ("username=" & ConfigurationData.Username & "&password=" & ConfigurationData.Password)
+            Dim strTemp = ("username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password))
             Dim strResults = ISPPost("https://www.g-node.com.au/login.asp", strTemp, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             ' A failed login comes back as a normal page, so it is detected by its text rather
             ' than by HTTP status.

@@ -11,7 +11,7 @@ Public Class Optus
             SetRolloverDate(ConfigurationData, ISPReturnData)
             ' The login form takes only the part before the domain, in lower case.
             Dim FirstPart As String = ConfigurationData.Username.ToLower.Replace("@optusnet.com.au", "")
-            Dim PostData As String = "spEntityID=https://optussmartsafe.optus.com.au/shibboleth&j_username=" + FirstPart + "&j_password=" + ConfigurationData.Password + "&j_principal_type=ISP&j_security_check=true&rememberMe=on"
+            Dim PostData As String = "spEntityID=https://optussmartsafe.optus.com.au/shibboleth&j_username=" + Net.WebUtility.UrlEncode(FirstPart) + "&j_password=" + Net.WebUtility.UrlEncode(ConfigurationData.Password) + "&j_principal_type=ISP&j_security_check=true&rememberMe=on"
             Dim Postreply As String = ISPPost("https://idp.optusnet.com.au/idp/optus/Authn/Service/ISP", PostData, CookieContainer, System.Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             If Postreply.Contains("Invalid username or password") And Not Debugger.IsAttached Then
                 ISPReturnData.ErrorMessage = "Login Failed"
