@@ -24,6 +24,14 @@ Public Class MemberSiteFetcherTests
         Assert.Contains(message, ret.ErrorMessage)
     End Sub
 
+    ' The text item with this label, or Nothing.
+    Private Shared Function Text(ByVal ret As ISPReturnData, ByVal label As String) As String
+        For Each item As TextItem In ret.TextItemList
+            If item.Label = label Then Return item.Data
+        Next
+        Return Nothing
+    End Function
+
     ' The Basic credentials go inside TLS: the proxy is first asked for a tunnel to the https port.
     <Fact>
     Public Sub BettaMomentumSignsOnThroughATunnel()
@@ -39,6 +47,18 @@ Public Class MemberSiteFetcherTests
         End Using
         proxy.Stop()
         Assert.True(fetch.Wait(30000))
+    End Sub
+
+    ' comcen's plan is charged: 13086.4 MB in all against 12000 MB at $0.10 a MB.
+    <Fact>
+    Public Sub ComCenChargedPlanOverTheLimitShowsTheExcessCost()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("comcen")
+        cfg.ExcessRate = "0.1"
+
+        Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
+
+        Assert.Equal("", ret.ErrorMessage)
+        Assert.Equal("$108.64", Text(ret, "Excess Cost :"))
     End Sub
 
 End Class

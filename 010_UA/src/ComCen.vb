@@ -119,7 +119,8 @@ Public Class ComCen
             ' When the key is missing, ExcessType stays Nothing. VB compares Nothing as "", so
             ' this is False.
             If ExcessType = "charged" Then
-                ExcessCost = (CSng(Val(ConfigurationData.PeakUsageLimit)) - PeakTotal) * CSng(Val(ConfigurationData.ExcessRate))
+                Excess = True
+                ExcessCost = Math.Max(PeakTotal - CSng(Val(ConfigurationData.PeakUsageLimit)), 0) * CSng(Val(ConfigurationData.ExcessRate))
             End If
 
             ProcessISPData(ConfigurationData, ISPReturnData)

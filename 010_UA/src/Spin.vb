@@ -98,7 +98,8 @@ Public Class Spin
             End If
             Dim Temp As Single
             If userchargetype = "charged" Then
-                Temp = (userdatalimit - usertotaldl) * userchargerate
+                eof = True
+                Temp = Math.Max(usertotaldl - userdatalimit, 0) * userchargerate
             End If
 
             ' This must follow the assignments above and come before the graph and text items,
