@@ -61,4 +61,18 @@ Public Class MemberSiteFetcherTests
         Assert.Equal("$108.64", Text(ret, "Excess Cost :"))
     End Sub
 
+    ' amnet's offpeak peering is over its limit, its peak peering is not.
+    <Fact>
+    Public Sub AmnetIsShapedByThePeeringOfTheCurrentPeriod()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("amnet")
+        cfg.OffpeakStartHour = CStr(Now.Hour)
+        cfg.OffpeakEndHour = CStr((Now.Hour + 2) Mod 24)
+
+        Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
+
+        Assert.Equal("", ret.ErrorMessage)
+        Assert.True(ret.OffpeakNow)
+        Assert.Equal("YES", Text(ret, "Shaped :"))
+    End Sub
+
 End Class

@@ -81,9 +81,9 @@ Public Class amnet
             Else
 
                 If ISPReturnData.OffpeakNow = True Then
-                    If PeakPL > PeakLimit Then ISPReturnData.ShapedNow = True
-                Else
                     If OffPeakPL > OffPeakLimit Then ISPReturnData.ShapedNow = True
+                Else
+                    If PeakPL > PeakLimit Then ISPReturnData.ShapedNow = True
                 End If
             End If
 
