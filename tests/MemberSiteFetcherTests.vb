@@ -75,4 +75,22 @@ Public Class MemberSiteFetcherTests
         Assert.Equal("YES", Text(ret, "Shaped :"))
     End Sub
 
+    ' The period start is worked out whatever the culture's calendar and date separator, for a
+    ' rollover day that some months lack.
+    <Fact>
+    Public Sub ISageReadsTheUsageUnderAnotherDateCulture()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("isage")
+        cfg.RolloverDay = "31"
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ar-SA")
+        Try
+            Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
+
+            Assert.Equal("", ret.ErrorMessage)
+            Assert.Equal(2345.67, CDbl(ret.PeakDownload), 1)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
 End Class

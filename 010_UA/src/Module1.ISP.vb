@@ -120,7 +120,7 @@ Partial Public Module Module1
     End Sub
 
     ' The given day of Month's month, or its last day when the month is shorter.
-    Private Function MonthDay(ByVal Month As Date, ByVal intDay As Integer) As Date
+    Friend Function MonthDay(ByVal Month As Date, ByVal intDay As Integer) As Date
         Return New Date(Month.Year, Month.Month, Math.Min(intDay, Date.DaysInMonth(Month.Year, Month.Month)))
     End Function
 

@@ -40,9 +40,9 @@ Public Class iSage
             ' The period starts on RolloverDay of this month, or of last month if that day is
             ' still ahead. For example, day 15 while today is the 10th gives last month's 15th. On
             ' the rollover day itself, midnight is before Now, so the period starts today. A day
-            ' past the end of this month makes ParseExact throw into the Catch.
-            dtmStartDate = Date.ParseExact(ConfigurationData.RolloverDay & "/" & Now.Month & "/" & Now.Year, "d/M/yyyy", Nothing)
-            If dtmStartDate > Now Then dtmStartDate = dtmStartDate.AddMonths(-1)
+            ' past the end of a month falls on that month's last day.
+            dtmStartDate = MonthDay(Now, CInt(Val(ConfigurationData.RolloverDay)))
+            If dtmStartDate > Now Then dtmStartDate = MonthDay(Now.AddMonths(-1), CInt(Val(ConfigurationData.RolloverDay)))
 
             ' Day and month are zero-padded, so 5 becomes "05". The range runs from period start
             ' to today.
