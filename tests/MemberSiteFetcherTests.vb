@@ -93,4 +93,16 @@ Public Class MemberSiteFetcherTests
         End Try
     End Sub
 
+    ' adam's feed gives a newsgroup quota of 0.
+    <Fact>
+    Public Sub AdamWithoutANewsgroupQuotaChecksTheAlerts()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("adam")
+        cfg.AlertEnable = True
+        cfg.AlertValue.Items.Add("90%")
+
+        Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
+
+        Assert.Equal("", ret.ErrorMessage)
+    End Sub
+
 End Class

@@ -172,7 +172,7 @@ Public Class Adam
                         End If
                     End If
                     'newsgroup
-                    If Math.Floor(CInt(Math.Floor(newsgroupd / newsgroupl * 1000) / 10)) >= CInt(Val(tmpstr)) Then
+                    If newsgroupl > 0 AndAlso Math.Floor(CInt(Math.Floor(newsgroupd / newsgroupl * 1000) / 10)) >= CInt(Val(tmpstr)) Then
                         If ConfigurationData.Alert4Count < tmpi Then
                             ConfigurationData.Alert4Count += 1
                             CreateImageFile(ConfigurationData, ISPReturnData)
