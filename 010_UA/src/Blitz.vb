@@ -17,7 +17,10 @@ Public Class Blitz
             Dim PageData As String = ISPGet("https://members.blitzip.com.au/broadband/custusage", CookieContainer, System.Net.CredentialCache.DefaultCredentials, "https://members.blitzip.com.au/broadband/custusage")
 
             Dim DSLID As String = ExtractText(PageData, "id=""edit-dsl_id""><option value", 0, "=", ">", 1).Replace("""", "")
-            If DSLID = "" Then Exit Sub
+            If DSLID = "" Then
+                ISPReturnData.ErrorMessage = "Error Parsing Website"
+                Exit Sub
+            End If
 
             Dim DSLToken As String = ExtractText(PageData, "[token]"" value", 0, "=""", """", 1).Replace("""", "")
 
