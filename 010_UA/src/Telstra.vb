@@ -159,14 +159,18 @@ Public Class Telstra
 
     ''' <summary>
     ''' Converts decimal hours to text, e.g. 2.51 gives "2hr 30min 36sec". Seconds are rounded to
-    ''' the nearest whole second, while hours and minutes are floored.
+    ''' the nearest whole second, while hours and minutes are floored; a rounded-up 60sec carries
+    ''' into the minutes. A negative value reads as its size after a minus sign.
     ''' </summary>
     Public Function ConvertToTime(ByVal DecTime As Single) As String
+        If DecTime < 0 Then Return "-" & ConvertToTime(-DecTime)
         Dim t_hrs As Integer = Math.Floor(DecTime)
         Dim t_minsDec As Single = (DecTime - t_hrs) * 60
         Dim t_mins As Integer = Math.Floor(t_minsDec)
         Dim t_secsDec As Double = (DecTime - t_hrs - (t_mins / 60)) * 60 * 60
         Dim t_secs As Integer = t_secsDec
+        If t_secs = 60 Then t_secs = 0 : t_mins += 1
+        If t_mins = 60 Then t_mins = 0 : t_hrs += 1
         Return t_hrs & "hr " & t_mins & "min " & t_secs & "sec"
     End Function
 
