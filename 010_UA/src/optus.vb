@@ -38,19 +38,19 @@ Public Class Optus
                     lastupdated = ExtractText(webreply, "Last Update:", 0, "<td >", "  ", 1)
                     ' The text must match this pattern exactly. A FormatException here ends up in
                     ' ErrorMessage through the Catch below.
-                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Nothing)
+                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Globalization.CultureInfo.InvariantCulture)
                 ElseIf Plan.Contains("GB monthly data usage") Or (Plan.Contains("'yes'") And Plan <> "'yes' Power") Then
                     ISPReturnData.PeakUpload = Val(ExtractText(webreply, "<td headers='planDataU'", 0, ">", "<", 1))
                     ISPReturnData.PeakDownload = Val(ExtractText(webreply, "<td headers='planDataU'", 20, ">", "<", 1))
                     lastupdated = Trim(ExtractText(webreply, "Last Update:", 0, "<td >", " AET", 1))
-                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Nothing)
+                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Globalization.CultureInfo.InvariantCulture)
 
                 Else
                     ' Off-peak plans read no upload figure, so PeakUpload keeps its default.
                     ISPReturnData.PeakDownload = Val(ExtractText(webreply, "<td headers='planDataU'", 0, ">", "<", 3))
                     ISPReturnData.OffpeakDownload = Val(ExtractText(webreply, "<td headers='yesDataU'", 0, ">", "<", 1))
                     lastupdated = ExtractText(webreply, "Last Update:", 0, "<td >", "  ", 1)
-                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Nothing)
+                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Globalization.CultureInfo.InvariantCulture)
                 End If
 
             Else
@@ -61,7 +61,7 @@ Public Class Optus
                     ' read from the cell that follows it.
                     ISPReturnData.PeakDownload = Val(ExtractText(webreply, "<td>" & ExtractText(webreply, "<th>Upload</th>", 0, "<td>", "<", 1) & "</td>", 0, "<td>", "<", 1))
                     lastupdated = ExtractText(webreply, "Last Update:", 0, "update"">", " AET", 1)
-                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Nothing)
+                    ISPReturnData.LastUpdated = DateTime.ParseExact(lastupdated, "dd MMM yy hh:mmtt", Globalization.CultureInfo.InvariantCulture)
                 Else
                     ISPReturnData.ErrorMessage = "Error parsing website"
                     Exit Sub
