@@ -87,9 +87,11 @@ Public Class WallpaperTests
             Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(252, 217).ToArgb())
             Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(331, 276).ToArgb())
             Assert.Equal(Color.Orange.ToArgb(), Wallpaper.GetPixel(332, 277).ToArgb())
-            ' The 40x50 image sits in the middle of its frame, which starts under the caption.
+            ' The 40x50 image sits in the middle of its 80x60 frame, which starts under the caption
+            ' at (302, 37): from (322, 42) to (361, 91).
             Assert.Equal(Color.Orange.ToArgb(), Wallpaper.GetPixel(360, 34).ToArgb())
             Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(360, 45).ToArgb())
+            Assert.Equal(Color.FromArgb(&H33, &H66, &H99).ToArgb(), Wallpaper.GetPixel(323, 43).ToArgb())
         End Using
     End Sub
 
