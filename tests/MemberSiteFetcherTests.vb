@@ -93,6 +93,22 @@ Public Class MemberSiteFetcherTests
         End Try
     End Sub
 
+    ' ComCen's update time is read as written, whatever the culture's calendar.
+    <Fact>
+    Public Sub ComCenUpdateTimeReadsUnderAnotherCalendar()
+        Dim cfg As ConfigurationData = ISPTests.StubConfiguration("comcen")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("th-TH")
+        Try
+            Dim ret As ISPReturnData = New ISPData(cfg).ISPReturnData
+
+            Assert.Equal("", ret.ErrorMessage)
+            Assert.Equal(CStr(ISPTests.Accounts()("comcen")("last_update")), ret.LastUpdated.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     ' adam's feed gives a newsgroup quota of 0.
     <Fact>
     Public Sub AdamWithoutANewsgroupQuotaChecksTheAlerts()

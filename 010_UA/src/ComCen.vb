@@ -93,9 +93,9 @@ Public Class ComCen
                     ElseIf Pair(0) = "offPeakPeriodStart" Then
                     ElseIf Pair(0) = "offPeakPeriodEnd" Then
                     ElseIf Pair(0) = "lastUpdated" Then
-                        ' A Nothing provider means the current culture. The text must match this
-                        ' pattern exactly, or ParseExact throws.
-                        ISPReturnData.LastUpdated = DateTime.ParseExact(Pair(1), "yyyy-MM-dd HH:mm:ss", Nothing)
+                        ' Read with the invariant culture, whatever the machine's calendar. The text
+                        ' must match this pattern exactly, or ParseExact throws.
+                        ISPReturnData.LastUpdated = DateTime.ParseExact(Pair(1), "yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                     ElseIf Pair(0) = "inboundTotal" Then
                         PeakTotal = Val(Pair(1))
                     ElseIf Pair(0) = "outboundTotal" Then
