@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Web.Script.Serialization
 Imports BigPondUsage
 Imports Xunit
 
@@ -17,27 +15,17 @@ Public Class BigPondUsageTests
         Assert.Contains("has not been downloaded", ex.Message)
     End Sub
 
-    <Theory>
-    <InlineData("bp-pass")>
-    <InlineData("bp+pass #1")>
-    Public Sub DownloadUsageSignsOnAndReadsThePages(ByVal strPassword As String)
-        ' The telstra account of stubs/isp/accounts.json, with the password given.
-        Dim original As String = File.ReadAllText(ISPTests.AccountsFile())
-        Try
-            Dim accounts = ISPTests.Accounts()
-            accounts("telstra")("password") = strPassword
-            File.WriteAllText(ISPTests.AccountsFile(), New JavaScriptSerializer().Serialize(accounts))
-            Dim usage As New Usage("bpuser@bigpond.com", strPassword)
-            usage.SetProxy("127.0.0.1", StubPort())
-            usage.DownloadUsage()
-            Assert.Equal("BigPond Elite Broadband 12GB", usage.Plan)
-            Assert.Equal(12000.0, usage.UsageAllowance)
-            Assert.Equal(3642.6, usage.CurrentUsage, 2)
-            Assert.Equal(3210.5, usage.CurrentDownloadedUsage, 2)
-            Assert.Equal(432.1, usage.CurrentUploadedUsage, 2)
-        Finally
-            File.WriteAllText(ISPTests.AccountsFile(), original)
-        End Try
+    <Fact>
+    Public Sub DownloadUsageSignsOnAndReadsThePages()
+        ' The telstra account of stubs/isp/accounts.json, whose password holds &, +, %, a space and #.
+        Dim usage As New Usage("bpuser@bigpond.com", CStr(ISPTests.Accounts()("telstra")("password")))
+        usage.SetProxy("127.0.0.1", StubPort())
+        usage.DownloadUsage()
+        Assert.Equal("BigPond Elite Broadband 12GB", usage.Plan)
+        Assert.Equal(12000.0, usage.UsageAllowance)
+        Assert.Equal(3642.6, usage.CurrentUsage, 2)
+        Assert.Equal(3210.5, usage.CurrentDownloadedUsage, 2)
+        Assert.Equal(432.1, usage.CurrentUploadedUsage, 2)
     End Sub
 
     <Fact>

@@ -467,21 +467,13 @@ Module Module1
             Dim OffsetX As Integer
             ' The frame starts 2 px in, half the border. A source narrower than the frame is
             ' centred by TargetRectangle already, so the frame does not move for it.
-            If FormData.Width - BorderWidth < SourceBitmap.Width Then
-                OffsetX = CInt(0 + (BorderWidth / 2))
-            Else
-                OffsetX = CInt(0 + (BorderWidth / 2))
-            End If
+            OffsetX = CInt(0 + (BorderWidth / 2))
 
             'Define the offset bitmap location
             Dim OffsetY2 As Integer
             ' The frame starts under the caption: with one, at 15 + 2 = 17. A shorter source is
             ' centred by TargetRectangle.
-            If FormData.Height - BorderWidth < SourceBitmap.Height Then
-                OffsetY2 = CInt(OffsetY + (BorderWidth / 2))
-            Else
-                OffsetY2 = CInt(OffsetY + (BorderWidth / 2))
-            End If
+            OffsetY2 = CInt(OffsetY + (BorderWidth / 2))
 
             Dim ImageTargetFrame As New Rectangle(OffsetX, OffsetY2, CInt(FormData.Width - BorderWidth), CInt(FormData.Height - BorderWidth))
 
