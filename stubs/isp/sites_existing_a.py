@@ -1,5 +1,5 @@
 # Part of the ISP stand-in: pages of these ISPs' member sites, rendered from accounts.json in the
-# shape each fetcher in 010_UA/src reads them: Adam, Amnet, BettaMomentum, Blitz, Cirrus, ComCen,
+# shape each fetcher in UA/ reads them: Adam, Amnet, BettaMomentum, Blitz, Cirrus, ComCen,
 # Dodo, G-node, Internode, iiNet. Figures in accounts.json are MB; pages that show GB divide by 1000.
 import base64
 import datetime

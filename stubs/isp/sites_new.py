@@ -1,6 +1,6 @@
 # Part of the ISP stand-in: the member pages of aaNet, AAPT, AAPT New, EFTel, exetel,
 # exetel wireless, Netspace and OntheNet. Each answer carries the figures of that ISP's entry in
-# accounts.json, shaped as its fetcher in 010_UA/src parses it; a wrong login gets the ISP's own
+# accounts.json, shaped as its fetcher in UA/ parses it; a wrong login gets the ISP's own
 # failure answer.
 import secrets
 from xml.sax.saxutils import escape
