@@ -16,10 +16,10 @@ Module Module1
             regKey.Close()
 
             'Removing Shutdown Script entries
-            Dim FrameworkPathLocalMachine As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Group Policy\State\Machine\Scripts"
-            Dim FrameworkPathLocalMachineGP As String = "SOFTWARE\Policies\Microsoft\Windows\System\Scripts"
-            RemoveShutdownScript(Application.StartupPath & Path.DirectorySeparatorChar & "UAShutdownUpdate.exe", FrameworkPathLocalMachine, "")
-            RemoveShutdownScript(Application.StartupPath & Path.DirectorySeparatorChar & "UAShutdownUpdate.exe", FrameworkPathLocalMachineGP, "")
+            Dim ScriptsPathLocalMachine As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Group Policy\State\Machine\Scripts"
+            Dim ScriptsPathLocalMachineGP As String = "SOFTWARE\Policies\Microsoft\Windows\System\Scripts"
+            RemoveShutdownScript(Application.StartupPath & Path.DirectorySeparatorChar & "UAShutdownUpdate.exe", ScriptsPathLocalMachine, "")
+            RemoveShutdownScript(Application.StartupPath & Path.DirectorySeparatorChar & "UAShutdownUpdate.exe", ScriptsPathLocalMachineGP, "")
 
             'Ensure Task Sched entries are removed on Windows 7
             Dim objSchedule As ScheduledTasks = Nothing
