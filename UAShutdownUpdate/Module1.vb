@@ -14,13 +14,13 @@ Module Module1
     Sub Main()
 
         Try
-            Dim glob As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("UAShutdownUpdate")
+            Dim prcs As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("UAShutdownUpdate")
 
             ' The list includes this process, so more than one entry means another copy is already
             ' running.
-            If glob.Length > 1 Then End
+            If prcs.Length > 1 Then End
 
-            glob = Nothing
+            prcs = Nothing
 
             If UnixDetected() Then
                 MessageBox.Show("UAShutdownUpdate is not yet supported under Mono.", "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
