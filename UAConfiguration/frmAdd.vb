@@ -25,7 +25,7 @@ Public Class frmAdd
 
         Dim newFormData, AFormData As WallpaperFormData
 
-        If FormType = 1 Then 'web image
+        If FormType = WallpaperFormType.WebForm Then 'web image
 
             If txtImageURL.Text = "" Or txtImageURL.Text = "http://" Then
                 MessageBox.Show("URL Required", "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -86,10 +86,10 @@ Public Class frmAdd
 
         If EditFlag = False Then 'new item
 
-            If FormType = 0 Then 'isp form
-                newFormData = New WallpaperFormData(0)
+            If FormType = WallpaperFormType.ImageForm Then 'isp form
+                newFormData = New WallpaperFormData(WallpaperFormType.ImageForm)
             Else 'web image form
-                newFormData = New WallpaperFormData(1)
+                newFormData = New WallpaperFormData(WallpaperFormType.WebForm)
                 newFormData.ShowLabel = chkShowLabel.Checked
                 newFormData.Label = txtLabel.Text
                 newFormData.URL = txtImageURL.Text
@@ -116,14 +116,14 @@ Public Class frmAdd
 
             CType(FormParent, frmConfiguration).lstForm.Items.Add(newFormData)
             ' Only the standard panel turns off its own Add button, so the list holds at most one.
-            If FormType = 0 Then CType(FormParent, frmConfiguration).btnAddISPForm.Enabled = False
+            If FormType = WallpaperFormType.ImageForm Then CType(FormParent, frmConfiguration).btnAddISPForm.Enabled = False
 
         Else 'we are in edit mode
 
             ' Edit mode relies on the parent's selection still pointing at the entry being edited.
             AFormData = CType(FormParent, frmConfiguration).lstForm.Items(CType(FormParent, frmConfiguration).lstForm.SelectedIndex)
 
-            If FormType = 0 Then 'isp form
+            If FormType = WallpaperFormType.ImageForm Then 'isp form
                 AFormData.FormType = WallpaperFormType.ImageForm
             Else 'web image form
                 AFormData.ShowLabel = chkShowLabel.Checked
@@ -199,7 +199,7 @@ Public Class frmAdd
         ' Val reads the size boxes, so an empty or non-numeric box counts as 0.
         Dim formWidth As Integer = Val(txtFormWidth.Text), formHeight As Integer = Val(txtFormHeight.Text)
 
-        If FormType = 1 And chkShowLabel.Checked = True Then 'web image
+        If FormType = WallpaperFormType.WebForm And chkShowLabel.Checked = True Then 'web image
             ' Leaves room for the label strip. For example, height 248 becomes 263, and bottom
             ' placement on a 1040-high working area gives Y = 777.
             formHeight = formHeight + 15
@@ -277,7 +277,7 @@ Public Class frmAdd
         lblWidth.Text = "Width: " & Windows.Forms.SystemInformation.WorkingArea.Width
         lblHeight.Text = "Height: " & Windows.Forms.SystemInformation.WorkingArea.Height
 
-        If FormType = 0 Then 'isp form
+        If FormType = WallpaperFormType.ImageForm Then 'isp form
             ' The tabs are rebuilt so that only the pages for this form type show. This also
             ' changes which index each page has.
             Me.TabControl1.TabPages.Clear()

@@ -302,7 +302,7 @@ Partial Public Class frmConfiguration
             lstForm.Items.Add(Form)
             ' A form of type 0 disables the Add ISP Form button, so only one such form can be
             ' added.
-            If Form.FormType = 0 Then btnAddISPForm.Enabled = False
+            If Form.FormType = WallpaperFormType.ImageForm Then btnAddISPForm.Enabled = False
         Next
 
         txtWallpaperUnixCommand.Text = NewConfigurationData.WallpaperUnixCommand

@@ -413,9 +413,9 @@ Partial Public Class frmConfiguration
         Dim objfrmAdd As New frmAdd
         objfrmAdd.EditFlag = False
         objfrmAdd.FormParent = Me
-        ' FormType 0 marks an ISP form and 1 a web image form, matching the FormType.ISPForm test
+        ' FormType 0 marks an ISP form and 1 a web image form, matching the WallpaperFormType.ImageForm test
         ' in btnEditForm_Click.
-        objfrmAdd.FormType = 0
+        objfrmAdd.FormType = WallpaperFormType.ImageForm
         objfrmAdd.txtFormWidth.Text = Size.X.ToString
         objfrmAdd.txtFormHeight.Text = Size.Y.ToString
         objfrmAdd.ShowDialog()
@@ -428,7 +428,7 @@ Partial Public Class frmConfiguration
         Dim objfrmAdd As New frmAdd
         objfrmAdd.EditFlag = False
         objfrmAdd.FormParent = Me
-        objfrmAdd.FormType = 1
+        objfrmAdd.FormType = WallpaperFormType.WebForm
         objfrmAdd.ShowDialog()
         objfrmAdd.Dispose()
 
@@ -449,7 +449,7 @@ Partial Public Class frmConfiguration
                     objfrmAdd.Dispose()
                     Exit Sub
                 Else
-                    objfrmAdd.FormType = 0
+                    objfrmAdd.FormType = WallpaperFormType.ImageForm
                     'Tick off newly chosen objects, if the user has been back to the other pages
                     LoadConfiguration(NewConfigurationData)
                     ' The current page ticks override the loaded values before the size is
@@ -464,7 +464,7 @@ Partial Public Class frmConfiguration
                 End If
             Else
                 ' A web form restores every stored field, including its own width and height.
-                objfrmAdd.FormType = 1
+                objfrmAdd.FormType = WallpaperFormType.WebForm
                 objfrmAdd.chkShowLabel.Checked = CType(lstForm.SelectedItem, UA.WallpaperFormData).ShowLabel
                 objfrmAdd.txtLabel.Text = CType(lstForm.SelectedItem, UA.WallpaperFormData).Label
                 objfrmAdd.txtImageURL.Text = CType(lstForm.SelectedItem, UA.WallpaperFormData).URL
