@@ -5,7 +5,7 @@ Public Class frmColourValue
 
 
     Public ColourValue As String
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColour.Click
+    Private Sub btnColour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColour.Click
         ' ColourValue must already hold an ARGB integer as text before this button is used,
         ' because CInt converts it back into a colour.
         ColorDialog1.Color = System.Drawing.Color.FromArgb(CInt(ColourValue))

@@ -126,7 +126,7 @@ Partial Public Class frmConfiguration
 #End Region
 #Region "Event Procedures: Configuration : Data Export"
 
-    Private Sub BtnFolderDialog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFolderDialog.Click
+    Private Sub btnFolderDialog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFolderDialog.Click
 
         Dim fbd As New FolderBrowserDialog()
         ' The dialog starts in the user's documents folder. Cancel leaves the current path
@@ -428,7 +428,7 @@ Partial Public Class frmConfiguration
 
     End Sub
 
-    Private Sub txtOffpeakStart_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOffpeakStartHour.KeyPress
+    Private Sub txtOffpeakStartHour_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOffpeakStartHour.KeyPress
 
         If Char.IsNumber(e.KeyChar) Or e.KeyChar = Chr(8) Then
             e.Handled = False
@@ -438,7 +438,7 @@ Partial Public Class frmConfiguration
 
     End Sub
 
-    Private Sub txtOffpeakEnd_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOffpeakEndHour.KeyPress
+    Private Sub txtOffpeakEndHour_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOffpeakEndHour.KeyPress
 
         If Char.IsNumber(e.KeyChar) Or e.KeyChar = Chr(8) Then
             e.Handled = False
@@ -480,7 +480,7 @@ Partial Public Class frmConfiguration
 
     End Sub
 
-    Private Sub cboChargesApplicable_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboExcessApplicable.SelectedIndexChanged
+    Private Sub cboExcessApplicable_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboExcessApplicable.SelectedIndexChanged
 
         If cboExcessApplicable.Text = "Yes" Then
             EnableControlChildren(grbCharges)
