@@ -346,7 +346,7 @@ Module Module1
 
         Dim OffsetY As Integer = 0
         Dim NewBitmap As Bitmap
-        Dim TextureWidth As Integer
+        Dim CaptionX As Integer
 
         ' A 15 px strip is added above the image area when a label is shown. OffsetY is reset to 0
         ' below and set back to 15 only after the caption is drawn, so the image background starts
@@ -367,23 +367,23 @@ Module Module1
         ' DPI, 5.6 at 120 DPI.
         Dim TextFont As New Font("Verdana", 7 * (96 / GetDPI()), FontStyle.Regular)
         Dim TextBrush As New SolidBrush(Color.FromArgb(FormData.ForeColour))
-        Dim TimeNow As String
+        Dim CaptionText As String
         OffsetY = 0
 
         'Draw labels and headers
         If FormData.ShowLabel = True Then
 
             If FormData.ShowBackground = True Then DrawRoundedRectangle(NewBitmapGraphics, 0, 0, CInt(FormData.Width) - 1, 13, Color.FromArgb(FormData.BackColour), True, True)
-            TimeNow = FormData.Label & " @ " & Format(Now, "h:mm tt")
-            Dim NewSize As SizeF = NewBitmapGraphics.MeasureString(TimeNow, TextFont, 1000, StringFormat.GenericTypographic)
-            TextureWidth = CInt(-(NewSize.Width / 2) + 5)
+            CaptionText = FormData.Label & " @ " & Format(Now, "h:mm tt")
+            Dim NewSize As SizeF = NewBitmapGraphics.MeasureString(CaptionText, TextFont, 1000, StringFormat.GenericTypographic)
+            CaptionX = CInt(-(NewSize.Width / 2) + 5)
 
             NewBitmapGraphics.ResetTransform()
             ' The origin moves to the panel's horizontal centre and 4 px down, so an x of -(text
             ' width / 2) + 5 centres the caption. A panel 200 wide with text 80 wide gives 100 -
             ' 40 + 5 = 65. The y of OffsetY - 4 cancels the 4 px shift.
             NewBitmapGraphics.TranslateTransform(Math.Round(Val(FormData.Width) / 2), 4, MatrixOrder.Append)
-            DrawOutlinedText(FormData.ShowBackground, Color.FromArgb(FormData.ForeColour), NewBitmapGraphics, TimeNow, TextFont, TextureWidth, OffsetY - 4, False)
+            DrawOutlinedText(FormData.ShowBackground, Color.FromArgb(FormData.ForeColour), NewBitmapGraphics, CaptionText, TextFont, CaptionX, OffsetY - 4, False)
             NewBitmapGraphics.ResetTransform()
             OffsetY = 15
 
@@ -464,18 +464,18 @@ Module Module1
             End If
 
             'Define the offset bitmap location
-            Dim OffsetX As Integer
+            Dim FrameOffsetX As Integer
             ' The frame starts 2 px in, half the border. A source narrower than the frame is
             ' centred by TargetRectangle already, so the frame does not move for it.
-            OffsetX = CInt(0 + (BorderWidth / 2))
+            FrameOffsetX = CInt(0 + (BorderWidth / 2))
 
             'Define the offset bitmap location
-            Dim OffsetY2 As Integer
+            Dim FrameOffsetY As Integer
             ' The frame starts under the caption: with one, at 15 + 2 = 17. A shorter source is
             ' centred by TargetRectangle.
-            OffsetY2 = CInt(OffsetY + (BorderWidth / 2))
+            FrameOffsetY = CInt(OffsetY + (BorderWidth / 2))
 
-            Dim ImageTargetFrame As New Rectangle(OffsetX, OffsetY2, CInt(FormData.Width - BorderWidth), CInt(FormData.Height - BorderWidth))
+            Dim ImageTargetFrame As New Rectangle(FrameOffsetX, FrameOffsetY, CInt(FormData.Width - BorderWidth), CInt(FormData.Height - BorderWidth))
 
             'Draw the image to the wallpaper
             NewBitmapGraphics.DrawImage(SourceBitmap, ImageTargetFrame, TargetRectangle, GraphicsUnit.Pixel)
@@ -504,8 +504,8 @@ Module Module1
                     NewStringFormat.FormatFlags = StringFormatFlags.FitBlackBox
                     NewStringFormat.Alignment = StringAlignment.Center
 
-                    Dim SizeF As New SizeF(FormData.Width, FormData.Height)
-                    Dim NewSize As New SizeF(NewBitmapGraphics.MeasureString(ex.Message, TextFont, SizeF, NewStringFormat))
+                    Dim LayoutSize As New SizeF(FormData.Width, FormData.Height)
+                    Dim NewSize As New SizeF(NewBitmapGraphics.MeasureString(ex.Message, TextFont, LayoutSize, NewStringFormat))
                     ' Centres the text block vertically: a panel 150 high with text 24 high gives
                     ' 63.
                     Dim VerticalIndent As Single = CSng((FormData.Height - NewSize.Height) / 2)
