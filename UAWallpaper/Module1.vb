@@ -467,7 +467,7 @@ Module Module1
             Dim FrameOffsetX As Integer
             ' The frame starts 2 px in, half the border. A source narrower than the frame is
             ' centred by TargetRectangle already, so the frame does not move for it.
-            FrameOffsetX = CInt(0 + (BorderWidth / 2))
+            FrameOffsetX = CInt(BorderWidth / 2)
 
             'Define the offset bitmap location
             Dim FrameOffsetY As Integer
@@ -505,7 +505,7 @@ Module Module1
                     NewStringFormat.Alignment = StringAlignment.Center
 
                     Dim LayoutSize As New SizeF(FormData.Width, FormData.Height)
-                    Dim NewSize As New SizeF(NewBitmapGraphics.MeasureString(ex.Message, TextFont, LayoutSize, NewStringFormat))
+                    Dim NewSize As SizeF = NewBitmapGraphics.MeasureString(ex.Message, TextFont, LayoutSize, NewStringFormat)
                     ' Centres the text block vertically: a panel 150 high with text 24 high gives
                     ' 63.
                     Dim VerticalIndent As Single = CSng((FormData.Height - NewSize.Height) / 2)
