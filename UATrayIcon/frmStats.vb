@@ -624,20 +624,20 @@ Public Class frmStats
             ' A 1×1 bitmap only supplies a Graphics object for measuring text.
             Dim B2 As Bitmap = New Bitmap(1, 1)
             Dim g As Graphics = Graphics.FromImage(B2)
-            Dim f3 As Font = New System.Drawing.Font(NewConfigurationData.Font, (NewConfigurationData.FontSize * (96 / GetDPI)), _
+            Dim TextFont As Font = New System.Drawing.Font(NewConfigurationData.Font, (NewConfigurationData.FontSize * (96 / GetDPI)), _
                 FontStyle.Regular)
-            Dim cnt As Integer = g.MeasureString("D/L: 0.00 kB/s", f3, 1000, StringFormat.GenericTypographic).Width
-            TextHeight = g.MeasureString("D/L: 0.00 kB/s", f3, 1000, StringFormat.GenericTypographic).Height
+            Dim TextWidth As Integer = g.MeasureString("D/L: 0.00 kB/s", TextFont, 1000, StringFormat.GenericTypographic).Width
+            TextHeight = g.MeasureString("D/L: 0.00 kB/s", TextFont, 1000, StringFormat.GenericTypographic).Height
             g.Dispose()
             B2.Dispose()
-            f3.Dispose()
+            TextFont.Dispose()
             ' The 52 matches the designer height of the graph picture box, and the 6 adds padding.
             pnlNICGraph.Height = TextHeight + 6 + 52
             ' The two rate labels are centred in the left and right quarters of the width. With a
             ' width of 225, a button of 30 and text 70 wide, the down label goes at (225 - 30 -
             ' 140) / 4 ≈ 14 and the up label at ((225 - 140) / 4) × 3 + 70 ≈ 134.
-            lblCurrentDownRate.Left = (pbxUsage.Width - btnNicGraph.Width - cnt * 2) / 4
-            lblCurrentUpRate.Left = ((pbxUsage.Width - cnt * 2) / 4) * 3 + cnt
+            lblCurrentDownRate.Left = (pbxUsage.Width - btnNicGraph.Width - TextWidth * 2) / 4
+            lblCurrentUpRate.Left = ((pbxUsage.Width - TextWidth * 2) / 4) * 3 + TextWidth
 
             pbxUsage.Image = b
             pbxUsage.Visible = True
