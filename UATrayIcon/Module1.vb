@@ -553,8 +553,8 @@ Module Module1
             'Updates the perfoemance counters, as with ATMs they don't interegrate.
             LastNicUsageDown = NicUsageDown
             LastNicUsageUp = NicUsageUp
-            NicUsageDown = NicValueDown.RawValue.ToString
-            NicUsageUp = NicValueUp.RawValue.ToString
+            NicUsageDown = NicValueDown.RawValue
+            NicUsageUp = NicValueUp.RawValue
 
             'Doing sanity checks. 
             If LastNicUsageDown = 0 Then
@@ -589,8 +589,8 @@ Module Module1
                                 'Load our colours and stuff
                                 Dim bolFound As Boolean = False
                                 Dim tempUsageColourValue As UsageColourValue
-                                For intX As Double = NewConfigurationData.IconISPUsageColourValue.Items.Count - 1 To 0 Step -1
-                                    tempUsageColourValue = CType(NewConfigurationData.IconISPUsageColourValue.Items(CInt(intX)), UsageColourValue)
+                                For intX As Integer = NewConfigurationData.IconISPUsageColourValue.Items.Count - 1 To 0 Step -1
+                                    tempUsageColourValue = CType(NewConfigurationData.IconISPUsageColourValue.Items(intX), UsageColourValue)
                                     If intCurrentISPUsage >= tempUsageColourValue.Percentage Then
                                         NicBrushColour = Color.FromArgb(CInt(tempUsageColourValue.Value))
                                         bolFound = True

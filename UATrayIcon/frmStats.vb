@@ -388,7 +388,7 @@ Public Class frmStats
                     If NewConfigurationData.ShowISPGraph _
                     Or NewConfigurationData.ShowISPStats Or NewConfigurationData.ShowNICStats Then
 
-                        If Val(NewConfigurationData.IconUpdateDelay) > 0 And Val(NewConfigurationData.IconUpdateDelay) < 61 Then
+                        If NewConfigurationData.IconUpdateDelay > 0 And NewConfigurationData.IconUpdateDelay < 61 Then
                             lblError.Visible = True
                             lblError.Text = "Delaying for " & NewConfigurationData.IconUpdateDelay & " Seconds"
                         End If
