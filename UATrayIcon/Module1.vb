@@ -381,7 +381,6 @@ Module Module1
             'This detirmines if we're showing statusses
             If Not ISPReturnData Is Nothing Then
                 'Store last ISPReturnData
-                LastISPReturnData = New UA.ISPReturnData
                 LastISPReturnData = ISPReturnData
                 If LastISPReturnData.Status = 1 Then LastISPReturnData.Status = 2
             End If
