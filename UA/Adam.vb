@@ -36,7 +36,7 @@ Public Class Adam
             ' non-numeric value counts as zero usage.
             ISPReturnData.PeakDownload = Val(GetElementsByTagName(UsageXMLDoc, "MegabytesDownloadedTotal"))
             ISPReturnData.PeakUpload = Val(GetElementsByTagName(UsageXMLDoc, "MegabytesUploadedTotal"))
-            Dim yahool As Single = Val(GetElementsByTagName(UsageXMLDoc, "MegabytesDownloadedExternal"))
+            Dim Externald As Single = Val(GetElementsByTagName(UsageXMLDoc, "MegabytesDownloadedExternal"))
             ' Local download is total minus external, e.g. 5000 MB total with 1200 MB external
             ' gives 3800 MB local.
             Dim Locald As Single = ISPReturnData.PeakDownload - CSng(Val(GetElementsByTagName(UsageXMLDoc, "MegabytesDownloadedExternal")))
@@ -59,7 +59,7 @@ Public Class Adam
 
             ' Percentages are floored to one decimal, e.g. 1234 of 5000 MB gives 246.8, which
             ' floors to 246 and shows as 24.6%.
-            ISPReturnData.GraphItemList.Add(New GraphItem("External " & Format(Math.Floor(yahool / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & yahool & " MB)", yahool, Val(ConfigurationData.PeakUsageLimit), False))
+            ISPReturnData.GraphItemList.Add(New GraphItem("External " & Format(Math.Floor(Externald / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & Externald & " MB)", Externald, Val(ConfigurationData.PeakUsageLimit), False))
             ISPReturnData.GraphItemList.Add(New GraphItem("Local " & Format(Math.Floor(Locald / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & Locald & " MB)", Locald, Val(ConfigurationData.PeakUsageLimit), False))
             ISPReturnData.GraphItemList.Add(New GraphItem("Uploads " & Format(Math.Floor(ISPReturnData.PeakUpload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10, "#0.0") & "% (" & ISPReturnData.PeakUpload & " MB)", ISPReturnData.PeakUpload, Val(ConfigurationData.PeakUsageLimit), False))
             ' Newsgroups use their own quota from the feed. This is Single division, so a zero
@@ -70,14 +70,14 @@ Public Class Adam
 
             ' Unfloored external percentage, which the external alert check below compares
             ' against.
-            ISPReturnData.PeakUsageValue = yahool / CSng(Val(ConfigurationData.PeakUsageLimit)) * 100
-            ISPReturnData.PeakUsageRemainingDescription = (Val(ConfigurationData.PeakUsageLimit) - yahool).ToString & " MB"
+            ISPReturnData.PeakUsageValue = Externald / CSng(Val(ConfigurationData.PeakUsageLimit)) * 100
+            ISPReturnData.PeakUsageRemainingDescription = (Val(ConfigurationData.PeakUsageLimit) - Externald).ToString & " MB"
             ' Guards the division. With no days left, the whole remainder is shown as the per-day
             ' figure. CInt rounds to nearest, e.g. 3000 MB over 7 days shows 429.
             If ISPReturnData.DaysLeft > 0 Then
-                ISPReturnData.PeakUsageRemainingPerDayDescription = CStr(CInt((Val(ConfigurationData.PeakUsageLimit) - yahool) / ISPReturnData.DaysLeft)) & " MB/Day (" & ISPReturnData.DaysLeft & " Days)"
+                ISPReturnData.PeakUsageRemainingPerDayDescription = CStr(CInt((Val(ConfigurationData.PeakUsageLimit) - Externald) / ISPReturnData.DaysLeft)) & " MB/Day (" & ISPReturnData.DaysLeft & " Days)"
             Else
-                ISPReturnData.PeakUsageRemainingPerDayDescription = CStr(CInt(Val(ConfigurationData.PeakUsageLimit) - yahool)) & " MB/Day (" & ISPReturnData.DaysLeft & " Days)"
+                ISPReturnData.PeakUsageRemainingPerDayDescription = CStr(CInt(Val(ConfigurationData.PeakUsageLimit) - Externald)) & " MB/Day (" & ISPReturnData.DaysLeft & " Days)"
             End If
             ISPReturnData.TextItemList.Add(New TextItem("External Left :", ISPReturnData.PeakUsageRemainingDescription))
             ISPReturnData.TextItemList.Add(New TextItem("External Avg. Left :", ISPReturnData.PeakUsageRemainingPerDayDescription))
