@@ -61,18 +61,15 @@ Public Class ComCen
                     If Pair(0) = "usagePeriodStart" Then
                     ElseIf Pair(0) = "usagePeriodEnd" Then
                     ElseIf Pair(0) = "inboundPeak" Then
-                        ' Variable names differ from the keys: outboundPeak goes to OffPeakUp,
-                        ' inboundOffPeak to PeakUp and outboundOffPeak to OffPeakDown. The block
-                        ' after the loop maps each one to the ISPReturnData field matching its
-                        ' key. These string-to-Single assignments throw on non-numeric text, while
+                        ' These string-to-Single assignments throw on non-numeric text, while
                         ' the Val keys below give 0.
                         PeakDown = Pair(1)
                     ElseIf Pair(0) = "outboundPeak" Then
-                        OffPeakUp = Pair(1)
-                    ElseIf Pair(0) = "inboundOffPeak" Then
                         PeakUp = Pair(1)
-                    ElseIf Pair(0) = "outboundOffPeak" Then
+                    ElseIf Pair(0) = "inboundOffPeak" Then
                         OffPeakDown = Pair(1)
+                    ElseIf Pair(0) = "outboundOffPeak" Then
+                        OffPeakUp = Pair(1)
                     ElseIf Pair(0) = "dataLimitTotal" Then
                     ElseIf Pair(0) = "dataLimitUp" Then
                         MaxDataUp = Val(Pair(1))
@@ -108,9 +105,9 @@ Public Class ComCen
             ' unset.
             If ConfigurationData.OffpeakAvailable Then
                 ISPReturnData.PeakDownload = PeakDown
-                ISPReturnData.PeakUpload = OffPeakUp
-                ISPReturnData.OffpeakDownload = PeakUp
-                ISPReturnData.OffpeakUpload = OffPeakDown
+                ISPReturnData.PeakUpload = PeakUp
+                ISPReturnData.OffpeakDownload = OffPeakDown
+                ISPReturnData.OffpeakUpload = OffPeakUp
             Else
                 ISPReturnData.PeakDownload = PeakTotal
                 ISPReturnData.PeakUpload = oPeakTotal
