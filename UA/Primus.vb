@@ -16,8 +16,8 @@ Public Class Primus
         Dim Response2 As String
         Dim PostData As String
         Dim TimeOffsetSpan As TimeSpan
-        Dim AptTimeMachine As DateTime
-        Dim TimeOffsetHours As String
+        Dim OffsetDate As DateTime
+        Dim TimeOffsetMinutes As String
         Dim ContentStart As Integer
         Dim ContentEnd As Integer
         Dim UsageStart As Date
@@ -29,12 +29,12 @@ Public Class Primus
             ' the credentials are posted. Every later request reuses the same container.
             ISPGet(LoginUrl, CookieContainer, Net.CredentialCache.DefaultCredentials, "") 'Get the login page to add cookies to cookiecontainer.
             TimeOffsetSpan = TimeSpan.FromMilliseconds(TimeOffsetSpan.Milliseconds)
-            AptTimeMachine = New Date(1900, 1, 1)
-            AptTimeMachine += TimeOffsetSpan
+            OffsetDate = New Date(1900, 1, 1)
+            OffsetDate += TimeOffsetSpan
             ' This is the local UTC offset in minutes less 60, taken at the date in
-            ' AptTimeMachine. At UTC+10 it is 600 - 60 = 540, which is posted as "-540".
-            TimeOffsetHours = CInt(TimeZone.CurrentTimeZone.GetUtcOffset(AptTimeMachine).TotalMinutes - 60).ToString
-            PostData = "Username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&submit=Login&URL=&timezoneoffset=-" & TimeOffsetHours
+            ' OffsetDate. At UTC+10 it is 600 - 60 = 540, which is posted as "-540".
+            TimeOffsetMinutes = CInt(TimeZone.CurrentTimeZone.GetUtcOffset(OffsetDate).TotalMinutes - 60).ToString
+            PostData = "Username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password) & "&submit=Login&URL=&timezoneoffset=-" & TimeOffsetMinutes
             Response = ISPPost(VerifyUrl, PostData, CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "") 'Posts login, and stores response and any cookies.
             ' A failed sign-in returns the login form again, so finding its heading means the
             ' credentials were rejected.

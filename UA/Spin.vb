@@ -32,7 +32,7 @@ Public Class Spin
                 ISPReturnData.ErrorMessage = "Login Failed"
                 Exit Sub
             End If
-            Dim eof As Boolean = False
+            Dim Excess As Boolean = False
             Dim field() As String
 
             ' The response has one key=value pair per LF-ended line. Trim drops a trailing CR. The
@@ -96,10 +96,10 @@ Public Class Spin
                 ISPReturnData.PeakDownload = usertotaldl
                 ISPReturnData.PeakUpload = usertotalul
             End If
-            Dim Temp As Single
+            Dim ExcessCost As Single
             If userchargetype = "charged" Then
-                eof = True
-                Temp = Math.Max(usertotaldl - userdatalimit, 0) * userchargerate
+                Excess = True
+                ExcessCost = Math.Max(usertotaldl - userdatalimit, 0) * userchargerate
             End If
 
             ' This must follow the assignments above and come before the graph and text items,
@@ -132,8 +132,8 @@ Public Class Spin
                 ISPReturnData.TextItemList.Add(New TextItem("Offpeak Avg. Left :", ISPReturnData.OffpeakUsageRemainingPerDayDescription))
                 ISPReturnData.TextItemList.Add(New TextItem("Offpeak U/L :", ISPReturnData.OffpeakUpload & " MB"))
             End If
-            If eof Then
-                ISPReturnData.TextItemList.Add(New TextItem("Excess Cost :", "$" & Format(Temp, "#0.00")))
+            If Excess Then
+                ISPReturnData.TextItemList.Add(New TextItem("Excess Cost :", "$" & Format(ExcessCost, "#0.00")))
             End If
             ' The shaping line is shown only when at least one limit is set to shape on reaching
             ' it.
