@@ -9,7 +9,7 @@ Public Class Soul
     Public Sub New(ByVal ConfigurationData As UA.ConfigurationData)
         Const UsageUrl As String = "https://service.mysoul.com.au/selfservice.cgi?session=login&sessionType=usage&username="
         Dim Response As String
-        Dim Temp As String
+        Dim MonthRow As String
 
         Try
             SetRolloverDate(ConfigurationData, ISPReturnData) 'Sets the rollover date.
@@ -23,14 +23,14 @@ Public Class Soul
             End If
             ' The current month's row is found by its label, built from the current culture's
             ' short month name and the year. The page text must match that format.
-            Temp = ExtractText(Response, Format(Now, ">MMM yyyy"), 0, "</TD>", "</TD></TR><TR>", 1)
+            MonthRow = ExtractText(Response, Format(Now, ">MMM yyyy"), 0, "</TD>", "</TD></TR><TR>", 1)
             ' The bold cells of the row are read by position: first upload, second download, then
             ' the offpeak upload and download.
-            ISPReturnData.PeakUpload = Val(ExtractText(Temp, "<B>", 0, "", "</B>", 1))
-            ISPReturnData.PeakDownload = Val(ExtractText(Temp, "<B>", 0, "", "</B>", 2))
+            ISPReturnData.PeakUpload = Val(ExtractText(MonthRow, "<B>", 0, "", "</B>", 1))
+            ISPReturnData.PeakDownload = Val(ExtractText(MonthRow, "<B>", 0, "", "</B>", 2))
             If ConfigurationData.OffpeakAvailable Then
-                ISPReturnData.OffpeakUpload = Val(ExtractText(Temp, "<B>", 0, "", "</B>", 3))
-                ISPReturnData.OffpeakDownload = Val(ExtractText(Temp, "<B>", 0, "", "</B>", 4))
+                ISPReturnData.OffpeakUpload = Val(ExtractText(MonthRow, "<B>", 0, "", "</B>", 3))
+                ISPReturnData.OffpeakDownload = Val(ExtractText(MonthRow, "<B>", 0, "", "</B>", 4))
             End If
             ISPReturnData.LastUpdated = Now
             ' This must run after the figures are set and before the items below, which read the

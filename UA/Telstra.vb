@@ -34,7 +34,7 @@ Public Class Telstra
             Dim bolHoursKb As Boolean = False ' Assume that Kb usage is being shown by Telstra, not hours and minutes.
             Dim wirelessOneDollarPerMB As Single
             Dim wirelessPerMBAfterOneDollarHit As Single
-            Dim text As String = "$0"
+            Dim strAdditionalCost As String = "$0"
             Dim strText As String
 
             strText = ExtractText(strResponse, "Monthly Plan Allowance", 0, "<td>", "</td>")
@@ -85,14 +85,14 @@ Public Class Telstra
             ISPReturnData.LastUpdated = Now
 
 
-            ' text stays "$0" unless usage is over the limit. Three hours over at 9.6 shows
-            ' "$28.80".
+            ' strAdditionalCost stays "$0" unless usage is over the limit. Three hours over at
+            ' 9.6 shows "$28.80".
             If bolWirelessPlan = True Then 'If account is a wireless account
                 If ISPReturnData.PeakDownload > Val(ConfigurationData.PeakUsageLimit) Then
                     If bolHoursKb = True Then
-                        text = "$" & Format(((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessOneDollarPerMB), "#0.00").ToString
+                        strAdditionalCost = "$" & Format(((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessOneDollarPerMB), "#0.00").ToString
                     Else
-                        text = "$" & ((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessPerMBAfterOneDollarHit).ToString
+                        strAdditionalCost = "$" & ((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessPerMBAfterOneDollarHit).ToString
                     End If
                 End If
             End If
@@ -142,7 +142,7 @@ Public Class Telstra
                     ISPReturnData.TextItemList.Add(New TextItem("Usage Left :", ISPReturnData.PeakUsageRemainingDescription))
                     ISPReturnData.TextItemList.Add(New TextItem("Usage Avg. Left :", ISPReturnData.PeakUsageRemainingPerDayDescription))
                 End If
-                ISPReturnData.TextItemList.Add(New TextItem("Additional Cost :", text))
+                ISPReturnData.TextItemList.Add(New TextItem("Additional Cost :", strAdditionalCost))
             End If
 
 

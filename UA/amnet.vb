@@ -12,7 +12,7 @@ Public Class amnet
         Dim PeakLimit As Single
         Dim OffPeakLimit As Single
         Dim HTMLout As String
-        Dim tmpstr As String
+        Dim PostData As String
 
         Try
             'determine next rollover date
@@ -27,7 +27,7 @@ Public Class amnet
             Dim ViewState As String
             ViewState = EncodeHexString(ExtractText(HTMLout, "__VIEWSTATE", 0, "value=""", """", 1))
             ' %24 is the URL-encoded "$" in the server control names.
-            tmpstr = "__EVENTTARGET=&__EVENTARGUMENT=" & _
+            PostData = "__EVENTTARGET=&__EVENTARGUMENT=" & _
                 "&__VIEWSTATE=" & ViewState & _
                 "&ctl00%24MemberToolsContent%24HiddenField_Redirect=" & _
                 "&ctl00%24MemberToolsContent%24txtUsername=" + Net.WebUtility.UrlEncode(ConfigurationData.Username) + _
@@ -36,7 +36,7 @@ Public Class amnet
 
             ' The same CookieContainer carries the logged-in session to the usage and logoff
             ' requests below.
-            HTMLout = ISPPost("https://myaccount.amnet.com.au/ClientLogin.aspx", tmpstr, CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
+            HTMLout = ISPPost("https://myaccount.amnet.com.au/ClientLogin.aspx", PostData, CookieContainer, Net.CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
 
             If HTMLout.Contains("The following error(s) occured") Then
                 ISPReturnData.ErrorMessage = "Login Failed"

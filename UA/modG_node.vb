@@ -18,8 +18,8 @@ Public Class G_node
             SetRolloverDate(ConfigurationData, ISPReturnData)
 
             ' Login 
-            Dim strTemp = ("username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password))
-            Dim strResults = ISPPost("https://www.g-node.com.au/login.asp", strTemp, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
+            Dim strPostData = ("username=" & Net.WebUtility.UrlEncode(ConfigurationData.Username) & "&password=" & Net.WebUtility.UrlEncode(ConfigurationData.Password))
+            Dim strResults = ISPPost("https://www.g-node.com.au/login.asp", strPostData, CookieContainer, CredentialCache.DefaultCredentials, "application/x-www-form-urlencoded", "")
             ' A failed login comes back as a normal page, so it is detected by its text rather
             ' than by HTTP status.
             If strResults.Contains("Incorrect username or password") Then
