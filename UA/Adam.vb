@@ -102,89 +102,89 @@ Public Class Adam
             End If
 
             If ConfigurationData.AlertEnable = True Then
-                Dim tmpMsgForm As frmMessage
-                Dim tmpi As Integer = 0
-                ' Thresholds are checked in list order, and tmpi is the 1-based position.
+                Dim MessageForm As frmMessage
+                Dim intPosition As Integer = 0
+                ' Thresholds are checked in list order, and intPosition is the 1-based position.
                 ' Percentages pass through CInt, which rounds, so 79.6% already meets an 80
                 ' threshold.
-                For Each tmpstr As String In ConfigurationData.AlertValue.Items
-                    tmpi += 1
+                For Each strAlertValue As String In ConfigurationData.AlertValue.Items
+                    intPosition += 1
 
                     'external
-                    If Math.Floor(CInt(ISPReturnData.PeakUsageValue)) >= CInt(Val(tmpstr)) Then
+                    If Math.Floor(CInt(ISPReturnData.PeakUsageValue)) >= CInt(Val(strAlertValue)) Then
                         ' The count is how many thresholds have already alerted for this category.
                         ' Each pass raises it by one, so every threshold fires once, and several
                         ' crossed together all fire in the same run.
-                        If ConfigurationData.Alert1Count < tmpi Then
+                        If ConfigurationData.Alert1Count < intPosition Then
                             ConfigurationData.Alert1Count += 1
                             CreateImageFile(ConfigurationData, ISPReturnData)
 
                             Dim strSubject As String
                             Dim strMessage As String
-                            strSubject = "You've used " & tmpstr & " of your external data allowance."
-                            strMessage = "You've reached " & tmpstr & " of your maximum external data allowance for this month."
+                            strSubject = "You've used " & strAlertValue & " of your external data allowance."
+                            strMessage = "You've reached " & strAlertValue & " of your maximum external data allowance for this month."
                             If ConfigurationData.AlertDialog = True Then
                                 ' Show is non-modal, so each alert opens its own window and the
                                 ' loop carries on.
-                                tmpMsgForm = New frmMessage
-                                tmpMsgForm.lblMessage.Text = strMessage
-                                tmpMsgForm.Show()
+                                MessageForm = New frmMessage
+                                MessageForm.lblMessage.Text = strMessage
+                                MessageForm.Show()
                             End If
                             If ConfigurationData.AlertEmail = True Then SendMail(ConfigurationData.AlertMailServer, ConfigurationData.AlertMailTo, strSubject, strMessage, False)
                         End If
                     End If
                     'local
-                    If Math.Floor(CInt(Math.Floor(Locald / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10)) >= CInt(Val(tmpstr)) Then
+                    If Math.Floor(CInt(Math.Floor(Locald / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10)) >= CInt(Val(strAlertValue)) Then
                         ' Same once-per-threshold rule as the external alert, with a separate
                         ' count for local usage.
-                        If ConfigurationData.Alert2Count < tmpi Then
+                        If ConfigurationData.Alert2Count < intPosition Then
                             ConfigurationData.Alert2Count += 1
                             CreateImageFile(ConfigurationData, ISPReturnData)
 
                             Dim strSubject As String
                             Dim strMessage As String
-                            strSubject = "You've used " & tmpstr & " of your local data allowance."
-                            strMessage = "You've reached " & tmpstr & " of your maximum local data allowance for this month."
+                            strSubject = "You've used " & strAlertValue & " of your local data allowance."
+                            strMessage = "You've reached " & strAlertValue & " of your maximum local data allowance for this month."
                             If ConfigurationData.AlertDialog = True Then
-                                tmpMsgForm = New frmMessage
-                                tmpMsgForm.lblMessage.Text = strMessage
-                                tmpMsgForm.Show()
+                                MessageForm = New frmMessage
+                                MessageForm.lblMessage.Text = strMessage
+                                MessageForm.Show()
                             End If
                             If ConfigurationData.AlertEmail = True Then SendMail(ConfigurationData.AlertMailServer, ConfigurationData.AlertMailTo, strSubject, strMessage, False)
                         End If
                     End If
                     'upload
-                    If Math.Floor(CInt(Math.Floor(ISPReturnData.PeakUpload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10)) >= CInt(Val(tmpstr)) Then
-                        If ConfigurationData.Alert3Count < tmpi Then
+                    If Math.Floor(CInt(Math.Floor(ISPReturnData.PeakUpload / Val(ConfigurationData.PeakUsageLimit) * 1000) / 10)) >= CInt(Val(strAlertValue)) Then
+                        If ConfigurationData.Alert3Count < intPosition Then
                             ConfigurationData.Alert3Count += 1
                             CreateImageFile(ConfigurationData, ISPReturnData)
 
                             Dim strSubject As String
                             Dim strMessage As String
-                            strSubject = "You've used " & tmpstr & " of your upload data allowance."
-                            strMessage = "You've reached " & tmpstr & " of your maximum upload data allowance for this month."
+                            strSubject = "You've used " & strAlertValue & " of your upload data allowance."
+                            strMessage = "You've reached " & strAlertValue & " of your maximum upload data allowance for this month."
                             If ConfigurationData.AlertDialog = True Then
-                                tmpMsgForm = New frmMessage
-                                tmpMsgForm.lblMessage.Text = strMessage
-                                tmpMsgForm.Show()
+                                MessageForm = New frmMessage
+                                MessageForm.lblMessage.Text = strMessage
+                                MessageForm.Show()
                             End If
                             If ConfigurationData.AlertEmail = True Then SendMail(ConfigurationData.AlertMailServer, ConfigurationData.AlertMailTo, strSubject, strMessage, False)
                         End If
                     End If
                     'newsgroup
-                    If newsgroupl > 0 AndAlso Math.Floor(CInt(Math.Floor(newsgroupd / newsgroupl * 1000) / 10)) >= CInt(Val(tmpstr)) Then
-                        If ConfigurationData.Alert4Count < tmpi Then
+                    If newsgroupl > 0 AndAlso Math.Floor(CInt(Math.Floor(newsgroupd / newsgroupl * 1000) / 10)) >= CInt(Val(strAlertValue)) Then
+                        If ConfigurationData.Alert4Count < intPosition Then
                             ConfigurationData.Alert4Count += 1
                             CreateImageFile(ConfigurationData, ISPReturnData)
 
                             Dim strSubject As String
                             Dim strMessage As String
-                            strSubject = "You've used " & tmpstr & " of your newsgroups data allowance."
-                            strMessage = "You've reached " & tmpstr & " of your maximum newsgroups data allowance for this month."
+                            strSubject = "You've used " & strAlertValue & " of your newsgroups data allowance."
+                            strMessage = "You've reached " & strAlertValue & " of your maximum newsgroups data allowance for this month."
                             If ConfigurationData.AlertDialog = True Then
-                                tmpMsgForm = New frmMessage
-                                tmpMsgForm.lblMessage.Text = strMessage
-                                tmpMsgForm.Show()
+                                MessageForm = New frmMessage
+                                MessageForm.lblMessage.Text = strMessage
+                                MessageForm.Show()
                             End If
                             If ConfigurationData.AlertEmail = True Then SendMail(ConfigurationData.AlertMailServer, ConfigurationData.AlertMailTo, strSubject, strMessage, False)
                         End If

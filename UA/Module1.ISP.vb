@@ -188,16 +188,16 @@ Partial Public Module Module1
     Public Sub ProcessAlerts(ByVal NewConfigurationData As ConfigurationData, ByVal NewISPReturnData As ISPReturnData)
         If Not NewConfigurationData.AlertEnable Then Exit Sub
         Dim strPeak As String = IIf(NewConfigurationData.OffpeakAvailable, "peak ", "")
-        Dim tmpi As Integer = 0
-        For Each tmpstr As String In NewConfigurationData.AlertValue.Items
-            tmpi += 1
-            If Math.Floor(CInt(NewISPReturnData.PeakUsageValue)) >= CInt(Val(tmpstr)) And NewConfigurationData.Alert1Count < tmpi Then
+        Dim intPosition As Integer = 0
+        For Each strAlertValue As String In NewConfigurationData.AlertValue.Items
+            intPosition += 1
+            If Math.Floor(CInt(NewISPReturnData.PeakUsageValue)) >= CInt(Val(strAlertValue)) And NewConfigurationData.Alert1Count < intPosition Then
                 NewConfigurationData.Alert1Count += 1
-                SendAlert(NewConfigurationData, NewISPReturnData, tmpstr, strPeak)
+                SendAlert(NewConfigurationData, NewISPReturnData, strAlertValue, strPeak)
             End If
-            If NewConfigurationData.OffpeakAvailable AndAlso Math.Floor(CInt(NewISPReturnData.OffpeakUsageValue)) >= CInt(Val(tmpstr)) And NewConfigurationData.Alert2Count < tmpi Then
+            If NewConfigurationData.OffpeakAvailable AndAlso Math.Floor(CInt(NewISPReturnData.OffpeakUsageValue)) >= CInt(Val(strAlertValue)) And NewConfigurationData.Alert2Count < intPosition Then
                 NewConfigurationData.Alert2Count += 1
-                SendAlert(NewConfigurationData, NewISPReturnData, tmpstr, "offpeak ")
+                SendAlert(NewConfigurationData, NewISPReturnData, strAlertValue, "offpeak ")
             End If
         Next
     End Sub
@@ -207,9 +207,9 @@ Partial Public Module Module1
         Dim strSubject As String = "You've used " & strValue & " of your " & strKind & "data allowance."
         Dim strMessage As String = "You've reached " & strValue & " of your maximum " & strKind & "data allowance for this month."
         If NewConfigurationData.AlertDialog Then
-            Dim tmpMsgForm As New frmMessage
-            tmpMsgForm.lblMessage.Text = strMessage
-            tmpMsgForm.Show()
+            Dim MessageForm As New frmMessage
+            MessageForm.lblMessage.Text = strMessage
+            MessageForm.Show()
         End If
         If NewConfigurationData.AlertEmail Then SendMail(NewConfigurationData.AlertMailServer, NewConfigurationData.AlertMailTo, strSubject, strMessage, False)
     End Sub
