@@ -229,7 +229,7 @@ Public Module Module1
             ElseIf NewField.FieldType Is GetType(ArrayList) Then
                 Dim NewList As New ArrayList
                 For Each Item As XmlElement In FieldElement.SelectNodes("Item")
-                    Dim NewFormData As New WallpaperFormData(0)
+                    Dim NewFormData As New WallpaperFormData(WallpaperFormType.ImageForm)
                     ReadFields(Item, NewFormData)
                     NewList.Add(NewFormData)
                 Next

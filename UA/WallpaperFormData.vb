@@ -70,9 +70,9 @@ Public Class WallpaperFormData
     ''' </summary>
     Public Overrides Function ToString() As String
 
-        If FormType = 0 Then
+        If FormType = WallpaperFormType.ImageForm Then
             Return "ISPUsage"
-        ElseIf FormType = 1 Then
+        ElseIf FormType = WallpaperFormType.WebForm Then
             Return "WebImage" & "  " & Label
         Else
             Return Nothing
