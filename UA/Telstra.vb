@@ -90,7 +90,7 @@ Public Class Telstra
             If bolWirelessPlan = True Then 'If account is a wireless account
                 If ISPReturnData.PeakDownload > Val(ConfigurationData.PeakUsageLimit) Then
                     If bolHoursKb = True Then
-                        strAdditionalCost = "$" & Format(((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessOneDollarPerMB), "#0.00").ToString
+                        strAdditionalCost = "$" & Format(((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessOneDollarPerMB), "#0.00")
                     Else
                         strAdditionalCost = "$" & ((ISPReturnData.PeakDownload - Val(ConfigurationData.PeakUsageLimit)) * wirelessPerMBAfterOneDollarHit).ToString
                     End If
