@@ -540,10 +540,10 @@ Public Class frmReports
 
             filestr.Seek(-54, IO.SeekOrigin.End)
 
-            Dim DailyTotalHour, DailyTotalMinute, DailyTotalSecond, LastDailyTotalHour, LastDailyTotalMinute, LastDailyTotalSecond, Datetxt As Integer
+            Dim ISPHour, ISPMinute, ISPSecond, PreviousHour, PreviousMinute, PreviousSecond, Datetxt As Integer
             Dim CurrentHour, CurrentSeconds, CurrentMinute As Byte
-            Dim StartTimeHour, StartTimeMinute, StartTimeSeconds As Byte
-            Dim DayStartUsageMB, DayEndUsageMB, DayStartUsageKB, DayEndUsageKB As Single
+            Dim PreviousISPHour, PreviousISPMinute, PreviousISPSecond As Byte
+            Dim PreviousDownloadMB, PreviousDownloadKB, PreviousUploadMB, PreviousUploadKB As Single
             Dim Offpeak As Boolean
 
             Do While filestr.Position >= 0
@@ -559,9 +559,9 @@ Public Class frmReports
                     ' The Int32 between the two time groups is not shown.
                     LogReader.ReadInt32()
 
-                    DailyTotalHour = LogReader.ReadByte
-                    DailyTotalMinute = LogReader.ReadByte
-                    DailyTotalSecond = LogReader.ReadByte
+                    ISPHour = LogReader.ReadByte
+                    ISPMinute = LogReader.ReadByte
+                    ISPSecond = LogReader.ReadByte
 
                     DownloadMB = LogReader.ReadSingle()
                     UploadMB = LogReader.ReadSingle()
@@ -575,7 +575,7 @@ Public Class frmReports
 
                     RowId.Add(filestr.Position - 54)
                     row(0) = Format(CurrentHour, "00") & ":" & Format(CurrentMinute, "00") & ":" & Format(CurrentSeconds, "00")
-                    row(1) = Format(DailyTotalHour, "00") & ":" & Format(DailyTotalMinute, "00") & ":" & Format(DailyTotalSecond, "00")
+                    row(1) = Format(ISPHour, "00") & ":" & Format(ISPMinute, "00") & ":" & Format(ISPSecond, "00")
 
                     ' Same offpeak rule as in maketable, keyed on the record hour and DownloadKB.
                     Offpeak = False
@@ -663,17 +663,17 @@ Public Class frmReports
 
                     ' Reads from offset 4 of the previous date's newest record: the record time,
                     ' the Int32, the three later time bytes and the four Singles.
-                    LastDailyTotalHour = LogReader.ReadByte
-                    LastDailyTotalMinute = LogReader.ReadByte
-                    LastDailyTotalSecond = LogReader.ReadByte
+                    PreviousHour = LogReader.ReadByte
+                    PreviousMinute = LogReader.ReadByte
+                    PreviousSecond = LogReader.ReadByte
                     LogReader.ReadInt32()
-                    StartTimeHour = LogReader.ReadByte
-                    StartTimeMinute = LogReader.ReadByte
-                    StartTimeSeconds = LogReader.ReadByte
-                    DayStartUsageMB = CSng(LogReader.ReadSingle())
-                    DayStartUsageKB = CSng(LogReader.ReadSingle())
-                    DayEndUsageMB = CSng(LogReader.ReadSingle())
-                    DayEndUsageKB = CSng(LogReader.ReadSingle())
+                    PreviousISPHour = LogReader.ReadByte
+                    PreviousISPMinute = LogReader.ReadByte
+                    PreviousISPSecond = LogReader.ReadByte
+                    PreviousDownloadMB = CSng(LogReader.ReadSingle())
+                    PreviousUploadMB = CSng(LogReader.ReadSingle())
+                    PreviousDownloadKB = CSng(LogReader.ReadSingle())
+                    PreviousUploadKB = CSng(LogReader.ReadSingle())
                     ' Nothing older is needed once the previous date's newest record has been
                     ' read.
                     Exit Do
@@ -707,18 +707,18 @@ Public Class frmReports
                 ' value minus the newest value of the date before. Example: 250 and 230 give 20.
                 ' If that date has no records, this row shows zeros and the totals equal the
                 ' newest values.
-                row(0) = Format(LastDailyTotalHour, "00") & ":" & Format(LastDailyTotalMinute, "00") & ":" & Format(LastDailyTotalSecond, "00")
-                row(1) = Format(StartTimeHour, "00") & ":" & Format(StartTimeMinute, "00") & ":" & Format(StartTimeSeconds, "00")
-                row(2) = DayStartUsageMB & " MB"
-                DayEndDownloadMB = DayStartUsageMB
-                row(3) = DayStartUsageKB & " MB"
-                DayEndUploadMB = DayStartUsageKB
+                row(0) = Format(PreviousHour, "00") & ":" & Format(PreviousMinute, "00") & ":" & Format(PreviousSecond, "00")
+                row(1) = Format(PreviousISPHour, "00") & ":" & Format(PreviousISPMinute, "00") & ":" & Format(PreviousISPSecond, "00")
+                row(2) = PreviousDownloadMB & " MB"
+                DayEndDownloadMB = PreviousDownloadMB
+                row(3) = PreviousUploadMB & " MB"
+                DayEndUploadMB = PreviousUploadMB
                 row(4) = "-"
                 row(5) = "-"
-                row(6) = DayEndUsageMB & " MB"
-                DayEndDownloadKB = DayEndUsageMB
-                row(7) = DayEndUsageKB & " MB"
-                DayEndUploadKB = DayEndUsageKB
+                row(6) = PreviousDownloadKB & " MB"
+                DayEndDownloadKB = PreviousDownloadKB
+                row(7) = PreviousUploadKB & " MB"
+                DayEndUploadKB = PreviousUploadKB
 
                 row(8) = "-"
                 row(9) = "-"
