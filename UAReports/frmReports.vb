@@ -670,10 +670,10 @@ Public Class frmReports
                     PreviousISPHour = LogReader.ReadByte
                     PreviousISPMinute = LogReader.ReadByte
                     PreviousISPSecond = LogReader.ReadByte
-                    PreviousDownloadMB = CSng(LogReader.ReadSingle())
-                    PreviousUploadMB = CSng(LogReader.ReadSingle())
-                    PreviousDownloadKB = CSng(LogReader.ReadSingle())
-                    PreviousUploadKB = CSng(LogReader.ReadSingle())
+                    PreviousDownloadMB = LogReader.ReadSingle()
+                    PreviousUploadMB = LogReader.ReadSingle()
+                    PreviousDownloadKB = LogReader.ReadSingle()
+                    PreviousUploadKB = LogReader.ReadSingle()
                     ' Nothing older is needed once the previous date's newest record has been
                     ' read.
                     Exit Do
