@@ -932,8 +932,7 @@ Public Class frmReports
 
         Try
             Dim CutOffDate As Date
-            Dim TotalDailyText As Integer
-            Dim OutputTotalDailyText As String
+            Dim CutOffLogDate As Integer
             ' "Now" deletes the whole log and ends the program, because no dates would remain to
             ' show.
             If cboMonths.SelectedIndex = 1 Then
@@ -957,10 +956,9 @@ Public Class frmReports
             End If
 
 
-            OutputTotalDailyText = Format(CutOffDate, "yyyyMM01")
             ' yyyyMMdd integers order the same way as the dates, so a plain >= selects records on
             ' or after the cutoff.
-            TotalDailyText = CInt(OutputTotalDailyText)
+            CutOffLogDate = CInt(Format(CutOffDate, "yyyyMM01"))
 
             Dim filestr As New System.IO.FileStream(AppDataPath & "usageagent.log", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
             Dim LogReader As New System.IO.BinaryReader(filestr)
@@ -972,7 +970,7 @@ Public Class frmReports
             Do While filestr.Position < filestr.Length
                 Datetxt = LogReader.ReadInt32() 'Get Date
 
-                If Datetxt >= TotalDailyText Then
+                If Datetxt >= CutOffLogDate Then
                     ' Copies the record field by field in the same 54-byte layout.
                     LogWriter.Write(Datetxt)
                     LogWriter.Write(LogReader.ReadByte)
