@@ -1076,7 +1076,6 @@ Public Class frmReports
             ' The RowId index equals the grid row index because detail rows come first in the
             ' grid.
             Dim LogRowId As Integer = RowId(RowNumber)
-            Dim i As Integer = RowNumber
 
             Try
                 Dim filestr As New System.IO.FileStream(AppDataPath & "usageagent.log", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
@@ -1086,13 +1085,12 @@ Public Class frmReports
 
                 ' This is the byte offset of the record. Example: 10 records (540 bytes) and
                 ' LogRowId 378 copy bytes 0 to 377, skip 378 to 431 and copy 432 to 539.
-                Dim RowToCopy As Integer = LogRowId
-                LogWriter.Write(LogReader.ReadBytes(RowToCopy))
+                LogWriter.Write(LogReader.ReadBytes(LogRowId))
 
                 filestr.Seek(54, IO.SeekOrigin.Current)
                 ' ReadBytes returns only what is left when asked for more, so this copies the rest
                 ' of the file.
-                LogWriter.Write(LogReader.ReadBytes(filestr.Length - (RowToCopy - 54)))
+                LogWriter.Write(LogReader.ReadBytes(filestr.Length - (LogRowId - 54)))
 
                 'Close Log file
                 LogReader.Close()
@@ -1110,7 +1108,7 @@ Public Class frmReports
             RefreshDetailed()
             dgvDetailed.SelectionMode = DataGridViewSelectionMode.CellSelect
             ' The same index now shows the record that followed the deleted one in the grid.
-            dgvDetailed.Rows(i).Selected = True
+            dgvDetailed.Rows(RowNumber).Selected = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Usage Agent", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
@@ -1138,7 +1136,6 @@ Public Class frmReports
 
         Try
             Dim LogRowId As Integer = RowId(e.RowIndex)
-            Dim i As Integer = e.RowIndex
 
             Dim DownloadMB, UploadMB, DownloadKB, UploadKB As Single
             ' Val reads the leading number and ignores the " MB" suffix. Text that does not start
