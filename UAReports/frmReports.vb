@@ -1140,33 +1140,33 @@ Public Class frmReports
             Dim DownloadMB, UploadMB, DownloadKB, UploadKB As Single
             ' Val reads the leading number and ignores the " MB" suffix. Text that does not start
             ' with a number gives 0.
-            DownloadMB = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(2), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
-            UploadMB = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(3), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
-            DownloadKB = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(6), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
-            UploadKB = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(7), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
+            DownloadMB = Val(dgvDetailed.Rows(e.RowIndex).Cells(2).Value.ToString())
+            UploadMB = Val(dgvDetailed.Rows(e.RowIndex).Cells(3).Value.ToString())
+            DownloadKB = Val(dgvDetailed.Rows(e.RowIndex).Cells(6).Value.ToString())
+            UploadKB = Val(dgvDetailed.Rows(e.RowIndex).Cells(7).Value.ToString())
 
             ' Cells are rewritten in the "<number> MB" form.
-            CType(dgvDetailed.Rows(e.RowIndex).Cells(2), System.Windows.Forms.DataGridViewTextBoxCell).Value() = DownloadMB.ToString() & " MB"
-            CType(dgvDetailed.Rows(e.RowIndex).Cells(3), System.Windows.Forms.DataGridViewTextBoxCell).Value() = UploadMB.ToString() & " MB"
-            CType(dgvDetailed.Rows(e.RowIndex).Cells(6), System.Windows.Forms.DataGridViewTextBoxCell).Value() = DownloadKB.ToString() & " MB"
-            CType(dgvDetailed.Rows(e.RowIndex).Cells(7), System.Windows.Forms.DataGridViewTextBoxCell).Value() = UploadKB.ToString() & " MB"
+            dgvDetailed.Rows(e.RowIndex).Cells(2).Value = DownloadMB.ToString() & " MB"
+            dgvDetailed.Rows(e.RowIndex).Cells(3).Value = UploadMB.ToString() & " MB"
+            dgvDetailed.Rows(e.RowIndex).Cells(6).Value = DownloadKB.ToString() & " MB"
+            dgvDetailed.Rows(e.RowIndex).Cells(7).Value = UploadKB.ToString() & " MB"
 
             Dim DownloadMBOffpeak, UploadMBOffpeak, TSingle As Single
 
             ' "-" in cell 4 marks an offpeak row, so the NIC values come from cells 8 and 9.
             If dgvDetailed.Rows(e.RowIndex).Cells(4).Value.ToString = "-" Then
-                DownloadMBOffpeak = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(8), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
-                UploadMBOffpeak = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(9), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
+                DownloadMBOffpeak = Val(dgvDetailed.Rows(e.RowIndex).Cells(8).Value.ToString())
+                UploadMBOffpeak = Val(dgvDetailed.Rows(e.RowIndex).Cells(9).Value.ToString())
 
-                CType(dgvDetailed.Rows(e.RowIndex).Cells(8), System.Windows.Forms.DataGridViewTextBoxCell).Value() = DownloadMBOffpeak.ToString() & " MB"
-                CType(dgvDetailed.Rows(e.RowIndex).Cells(9), System.Windows.Forms.DataGridViewTextBoxCell).Value() = UploadMBOffpeak.ToString() & " MB"
+                dgvDetailed.Rows(e.RowIndex).Cells(8).Value = DownloadMBOffpeak.ToString() & " MB"
+                dgvDetailed.Rows(e.RowIndex).Cells(9).Value = UploadMBOffpeak.ToString() & " MB"
 
             Else
-                DownloadMBOffpeak = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(4), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
-                UploadMBOffpeak = Val(CType(dgvDetailed.Rows(e.RowIndex).Cells(5), System.Windows.Forms.DataGridViewTextBoxCell).Value().ToString())
+                DownloadMBOffpeak = Val(dgvDetailed.Rows(e.RowIndex).Cells(4).Value.ToString())
+                UploadMBOffpeak = Val(dgvDetailed.Rows(e.RowIndex).Cells(5).Value.ToString())
 
-                CType(dgvDetailed.Rows(e.RowIndex).Cells(4), System.Windows.Forms.DataGridViewTextBoxCell).Value() = DownloadMBOffpeak.ToString() & " MB"
-                CType(dgvDetailed.Rows(e.RowIndex).Cells(5), System.Windows.Forms.DataGridViewTextBoxCell).Value() = UploadMBOffpeak.ToString() & " MB"
+                dgvDetailed.Rows(e.RowIndex).Cells(4).Value = DownloadMBOffpeak.ToString() & " MB"
+                dgvDetailed.Rows(e.RowIndex).Cells(5).Value = UploadMBOffpeak.ToString() & " MB"
 
             End If
 
