@@ -1151,7 +1151,7 @@ Public Class frmReports
             dgvDetailed.Rows(e.RowIndex).Cells(6).Value = DownloadKB.ToString() & " MB"
             dgvDetailed.Rows(e.RowIndex).Cells(7).Value = UploadKB.ToString() & " MB"
 
-            Dim DownloadMBOffpeak, UploadMBOffpeak, TSingle As Single
+            Dim DownloadMBOffpeak, UploadMBOffpeak, NICValue As Single
 
             ' "-" in cell 4 marks an offpeak row, so the NIC values come from cells 8 and 9.
             If dgvDetailed.Rows(e.RowIndex).Cells(4).Value.ToString = "-" Then
@@ -1188,18 +1188,18 @@ Public Class frmReports
             ' to two decimals. Example: 1.5 MB is stored as 1536. Zero is written directly because
             ' "#.##" formats 0 as an empty string, which would not convert to Single.
             If DownloadMBOffpeak = 0 Then
-                TSingle = 0
+                NICValue = 0
             Else
-                TSingle = Format(DownloadMBOffpeak * 1024, "#.##")
+                NICValue = Format(DownloadMBOffpeak * 1024, "#.##")
             End If
-            LogWriter.Write(TSingle)
+            LogWriter.Write(NICValue)
 
             If UploadMBOffpeak = 0 Then
-                TSingle = 0
+                NICValue = 0
             Else
-                TSingle = Format(UploadMBOffpeak * 1024, "#.##")
+                NICValue = Format(UploadMBOffpeak * 1024, "#.##")
             End If
-            LogWriter.Write(TSingle)
+            LogWriter.Write(NICValue)
 
             LogWriter.Close()
             filestr.Close()
