@@ -27,8 +27,6 @@ Public Class frmReports
     ''' </summary>
     Private RowId As New ArrayList
     Private NewConfigurationData As New UA.ConfigurationData
-    Private DisplayTypeIndex As Integer = 1
-    Private FormResizing As Boolean = False
     Private BoldFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     ''' <summary>
     ''' Starts True so CellValueChanged ignores rows added during load. RefreshDetailed sets it True
