@@ -522,7 +522,6 @@ Public Class frmReports
             Dim DateFound As Boolean = False
 
             Dim row(9) As String
-            Dim rowcount As Integer
             Dim DateRowCount As Integer
 
             Dim DownloadMB, UploadMB, DownloadKB, UploadKB, DownloadNIC, UploadNIC As Single
@@ -547,8 +546,6 @@ Public Class frmReports
             Do While filestr.Position >= 0
 
                 Datetxt = LogReader.ReadInt32() 'Get Date
-                ' rowcount numbers every record passed, with 1 for the last in the file.
-                rowcount = rowcount + 1
 
                 If Datetxt = SelectedDate Then
                     CurrentHour = LogReader.ReadByte
