@@ -118,11 +118,11 @@ Public Class frmReports
                 Dim Datetxt As Integer
                 Do While filestr.Position >= 0
 
-                    Dim LogTime As Integer
+                    Dim LogHour As Integer
 
                     Datetxt = LogReader.ReadInt32() 'Get Date
 
-                    LogTime = LogReader.ReadByte 'Get Hour
+                    LogHour = LogReader.ReadByte 'Get Hour
                     ' Every date in the file must be in LogDateArray. A date missing from it gives
                     ' a negative index, and the array access then throws.
                     i = LogDateArray.BinarySearch(Datetxt) 'Get Position
@@ -163,7 +163,7 @@ Public Class frmReports
 
                     'DefaultOffpeakStartHour, DefaultOffpeakEndHour, DefaultOffpeakUsageLimit
                     If Val(NewConfigurationData.OffpeakStartHour) <> 0 Or Val(NewConfigurationData.OffpeakEndHour) <> 0 Then
-                        If LogTime >= Val(NewConfigurationData.OffpeakStartHour) And LogTime < Val(NewConfigurationData.OffpeakEndHour) Then
+                        If LogHour >= Val(NewConfigurationData.OffpeakStartHour) And LogHour < Val(NewConfigurationData.OffpeakEndHour) Then
                             If Val(NewConfigurationData.OffpeakUsageLimit) = 0 Then
                                 Offpeak = True
                             Else
@@ -343,13 +343,13 @@ Public Class frmReports
 
                 Do While filestr.Position >= 0
 
-                    Dim LogTime As Integer
+                    Dim LogHour As Integer
 
 
                     Datetxt = LogReader.ReadInt32() 'Get Date
                     ' The key must be a String to match the items in MonthArray.
                     MonthKey = Microsoft.VisualBasic.Left(Datetxt.ToString, 6)
-                    LogTime = LogReader.ReadByte 'Get Hour
+                    LogHour = LogReader.ReadByte 'Get Hour
                     i = MonthArray.BinarySearch(MonthKey) 'Get Position
 
                     filestr.Seek(9, IO.SeekOrigin.Current)
@@ -379,7 +379,7 @@ Public Class frmReports
 
                     'DefaultOffpeakStartHour, DefaultOffpeakEndHour, DefaultOffpeakUsageLimit
                     If Val(NewConfigurationData.OffpeakStartHour) <> 0 Or Val(NewConfigurationData.OffpeakEndHour) <> 0 Then
-                        If LogTime >= Val(NewConfigurationData.OffpeakStartHour) And LogTime < Val(NewConfigurationData.OffpeakEndHour) Then
+                        If LogHour >= Val(NewConfigurationData.OffpeakStartHour) And LogHour < Val(NewConfigurationData.OffpeakEndHour) Then
                             If Val(NewConfigurationData.OffpeakUsageLimit) = 0 Then
                                 Offpeak = True
                             Else
