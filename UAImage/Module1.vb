@@ -112,8 +112,8 @@ Module Module1
                     If NewConfigurationData.RetrieveNICData Then
                         ' RawValue of a per-second counter is the running byte total, not a
                         ' rate.
-                        NicUsageDown = CStr(NicValueDown.RawValue)
-                        NicUsageUp = CStr(NicValueUp.RawValue)
+                        NicUsageDown = NicValueDown.RawValue
+                        NicUsageUp = NicValueUp.RawValue
                     End If
 
                     'Write log file if ping was successful
