@@ -106,8 +106,7 @@ namespace BigPondUsage
             }
             try
             {
-                string[] pageHtml = new string[3];
-                pageHtml = login.getPages();
+                string[] pageHtml = login.getPages();
 
                 // getPages returns pages in a fixed order, usage meter, then monthly, then daily,
                 // and GetHtml reports them in the same order.
@@ -160,8 +159,7 @@ namespace BigPondUsage
 
             try
             {
-                string[] pageHtml = new string[3];
-                pageHtml = login.getPages();
+                string[] pageHtml = login.getPages();
 
                 myUsageHtml = pageHtml[0];  // get my usage html
                 monthlyHtml = pageHtml[1];  // get monthly usage html
