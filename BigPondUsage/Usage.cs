@@ -787,7 +787,7 @@ namespace BigPondUsage
                     if (WirelessGPlan)
                     {
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                            (this.MonthlyUsageHistory).Values;
+                            this.MonthlyUsageHistory.Values;
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                             enumerator = values.GetEnumerator();
                         enumerator.MoveNext();
@@ -798,7 +798,7 @@ namespace BigPondUsage
                     else
                     {
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                            (this.MonthlyUsageHistory).Values;
+                            this.MonthlyUsageHistory.Values;
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                             enumerator = values.GetEnumerator();
                         enumerator.MoveNext();
@@ -831,7 +831,7 @@ namespace BigPondUsage
                         if (WirelessGPlan)
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -842,7 +842,7 @@ namespace BigPondUsage
                         else
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -879,7 +879,7 @@ namespace BigPondUsage
                         if (WirelessGPlan)
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -888,7 +888,7 @@ namespace BigPondUsage
                         else
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -898,7 +898,7 @@ namespace BigPondUsage
                     else
                     {
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                             enumerator = values.GetEnumerator();
                         enumerator.MoveNext();
@@ -933,7 +933,7 @@ namespace BigPondUsage
                         if (WirelessGPlan)
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -944,7 +944,7 @@ namespace BigPondUsage
                         else
                         {
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection values =
-                                (this.MonthlyUsageHistory).Values;
+                                this.MonthlyUsageHistory.Values;
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
@@ -1337,10 +1337,10 @@ namespace BigPondUsage
 
                         double[] row = new double[4];
 
-                        row[0] = (megabytes_ononpeak);
-                        row[1] = (megabytes_onoffpeak);
-                        row[2] = (megabytes_ofonpeak);
-                        row[3] = (megabytes_offpeak);
+                        row[0] = megabytes_ononpeak;
+                        row[1] = megabytes_onoffpeak;
+                        row[2] = megabytes_ofonpeak;
+                        row[3] = megabytes_offpeak;
 
                         k = k + 4;
 
