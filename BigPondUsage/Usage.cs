@@ -638,7 +638,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 try
                 {
@@ -652,7 +652,7 @@ namespace BigPondUsage
 
                         usageAllowance = usageAllowance.Replace(",", "");
 
-                        usageString = Convert.ToDouble(usageAllowance, new System.Globalization.NumberFormatInfo());
+                        usage = Convert.ToDouble(usageAllowance, new System.Globalization.NumberFormatInfo());
                     }
                     else
                     {
@@ -666,7 +666,7 @@ namespace BigPondUsage
                                 // Colons are removed, so a seconds value such as "0:45" reads as
                                 // 45.
                                 Seconds = Seconds.Replace(":", "");
-                                usageString = Convert.ToDouble(Seconds, new System.Globalization.NumberFormatInfo());
+                                usage = Convert.ToDouble(Seconds, new System.Globalization.NumberFormatInfo());
                             }
                             else
                             {
@@ -679,13 +679,13 @@ namespace BigPondUsage
                                 {
                                     double minutes = Convert.ToDouble(splitString[0], new System.Globalization.NumberFormatInfo());
                                     double seconds = Convert.ToDouble(splitString[1], new System.Globalization.NumberFormatInfo());
-                                    usageString = (minutes * 60d) + seconds;
+                                    usage = (minutes * 60d) + seconds;
                                 }
                                 else
                                 {
                                     double minutes = Convert.ToDouble(splitString[1], new System.Globalization.NumberFormatInfo());
                                     double seconds = Convert.ToDouble(splitString[2], new System.Globalization.NumberFormatInfo());
-                                    usageString = (minutes * 60d) + seconds;
+                                    usage = (minutes * 60d) + seconds;
                                 }                                                              
                             }
                         }
@@ -698,7 +698,7 @@ namespace BigPondUsage
                             double minutes = Convert.ToDouble(splitString[1], new System.Globalization.NumberFormatInfo());
                             double seconds = Convert.ToDouble(splitString[2], new System.Globalization.NumberFormatInfo());
                             // For example "1:02:03 Hours" gives 3600 + 120 + 3 = 3723 seconds.
-                            usageString = (hours * 3600d) + (minutes * 60d) + seconds;
+                            usage = (hours * 3600d) + (minutes * 60d) + seconds;
                         }
                     }
                 }
@@ -706,7 +706,7 @@ namespace BigPondUsage
                 {
                 }
 
-                return usageString;
+                return usage;
             }
         }
 
@@ -717,7 +717,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 if (downloadStatus == false) throw new UsageNotDownloadedException(Properties.Resources.UsageDownloadExceptionString2);
 
@@ -751,7 +751,7 @@ namespace BigPondUsage
                                 // decimals before summing.
                                 double usageDay = (usageArray[i] / scalePixels) * scaleMegabytes;
                                 usageDay = Math.Round(usageDay, 2);
-                                usageString = usageString + usageDay;
+                                usage = usage + usageDay;
                             }
                         }
                     }
@@ -762,10 +762,10 @@ namespace BigPondUsage
                 }
                 else
                 {
-                    usageString = 0;
+                    usage = 0;
                 }
 
-                return usageString;
+                return usage;
             }
         }
 
@@ -776,7 +776,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 try
                 {
@@ -793,7 +793,7 @@ namespace BigPondUsage
                         enumerator.MoveNext();
                         // If MonthlyUsageHistory is empty, Current is null and indexing it throws
                         // NullReferenceException, which this getter does not catch.
-                        usageString = enumerator.Current[1];
+                        usage = enumerator.Current[1];
                     }
                     else
                     {
@@ -802,14 +802,14 @@ namespace BigPondUsage
                         System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                             enumerator = values.GetEnumerator();
                         enumerator.MoveNext();
-                        usageString = enumerator.Current[1];
+                        usage = enumerator.Current[1];
                     }
 
                 }
                 catch (FormatException)
                 {
                 }
-                return usageString;
+                return usage;
             }
         }
 
@@ -820,7 +820,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 try
                 {
@@ -837,7 +837,7 @@ namespace BigPondUsage
                             enumerator.MoveNext();
                             // Index 2 of the first monthly row is used as upload; timed plans
                             // return 0.
-                            usageString = enumerator.Current[2];
+                            usage = enumerator.Current[2];
                         }
                         else
                         {
@@ -846,18 +846,18 @@ namespace BigPondUsage
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
-                            usageString = enumerator.Current[2];
+                            usage = enumerator.Current[2];
                         }
                     }
                     else
                     {
-                        usageString = 0;
+                        usage = 0;
                     }
                 }
                 catch (FormatException)
                 {
                 }
-                return usageString;
+                return usage;
             }
         }
 
@@ -868,7 +868,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 try
                 {
@@ -883,7 +883,7 @@ namespace BigPondUsage
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
-                            usageString = enumerator.Current[4];
+                            usage = enumerator.Current[4];
                         }
                         else
                         {
@@ -892,7 +892,7 @@ namespace BigPondUsage
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
-                            usageString = enumerator.Current[4];
+                            usage = enumerator.Current[4];
                         }
                     }
                     else
@@ -904,14 +904,14 @@ namespace BigPondUsage
                         enumerator.MoveNext();
                         // On timed plans the first row has only three columns, so index 2
                         // (reserve) is used instead of 4.
-                        usageString = enumerator.Current[2];
+                        usage = enumerator.Current[2];
                     }
                 }
                 catch (FormatException)
                 {
                 }
 
-                return usageString;
+                return usage;
             }
         }
 
@@ -922,7 +922,7 @@ namespace BigPondUsage
         {
             get
             {
-                double usageString = 0;
+                double usage = 0;
 
                 try
                 {
@@ -939,7 +939,7 @@ namespace BigPondUsage
                             enumerator.MoveNext();
                             // Index 0 of the first monthly row is free usage; timed plans return
                             // 0.
-                            usageString = enumerator.Current[0];
+                            usage = enumerator.Current[0];
                         }
                         else
                         {
@@ -948,14 +948,14 @@ namespace BigPondUsage
                             System.Collections.Generic.Dictionary<KeyValuePair<string[], DateTime>, double[]>.ValueCollection.Enumerator
                                 enumerator = values.GetEnumerator();
                             enumerator.MoveNext();
-                            usageString = enumerator.Current[0];
+                            usage = enumerator.Current[0];
                         }
                     }
                 }
                 catch (FormatException)
                 {
                 }
-                return usageString;
+                return usage;
             }
         }
 
