@@ -648,11 +648,11 @@ namespace BigPondUsage
                     {
                         // Thousands separators are removed before parsing, so "1,234.5" gives
                         // 1234.5 MB.
-                        string usageAllowance = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", "MB</strong></td>");
+                        string usageText = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", "MB</strong></td>");
 
-                        usageAllowance = usageAllowance.Replace(",", "");
+                        usageText = usageText.Replace(",", "");
 
-                        usage = Convert.ToDouble(usageAllowance, new System.Globalization.NumberFormatInfo());
+                        usage = Convert.ToDouble(usageText, new System.Globalization.NumberFormatInfo());
                     }
                     else
                     {
