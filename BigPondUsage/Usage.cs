@@ -1119,23 +1119,23 @@ namespace BigPondUsage
                     return monthly;
                 }
                 
-                Dictionary<KeyValuePair<string[], DateTime>, double[]> cleanMonthly = new Dictionary<KeyValuePair<string[], DateTime>, double[]>();
+                Dictionary<KeyValuePair<string[], DateTime>, double[]> timedMonthly = new Dictionary<KeyValuePair<string[], DateTime>, double[]>();
 
                 // catch the enteire date (including link) -
-                Collection<string> cleanDates = Utils.substringArray(monthlyHtml, "<a href=\"../daily/default.do", "</a></td>");
+                Collection<string> timedDates = Utils.substringArray(monthlyHtml, "<a href=\"../daily/default.do", "</a></td>");
 
                 // catch downloaded and uploaded bytes
-                Collection<string> cleanBytes = Utils.substringArray(monthlyHtml, "<td class=\"tdRightNoWrap\">", "</td>");
+                Collection<string> timedBytes = Utils.substringArray(monthlyHtml, "<td class=\"tdRightNoWrap\">", "</td>");
 
-                int cleanK = 0;
-                for (int i = 0; i < cleanDates.Count; i = i + 1)
+                int timedK = 0;
+                for (int i = 0; i < timedDates.Count; i = i + 1)
                 {
 
                     // On timed plans each date has three cells, time, online MB and off-peak, so
-                    // cleanK advances by 3.
-                    string string_time = cleanBytes[cleanK + 0];
-                    string string_online = cleanBytes[cleanK + 1];
-                    string string_offpeak = cleanBytes[cleanK + 2];
+                    // timedK advances by 3.
+                    string string_time = timedBytes[timedK + 0];
+                    string string_online = timedBytes[timedK + 1];
+                    string string_offpeak = timedBytes[timedK + 2];
 
                     double time = 0; // in seconds
                     double megabytes_download = 0;
@@ -1232,24 +1232,24 @@ namespace BigPondUsage
                     row[1] = megabytes_download;
                     row[2] = megabytes_reserve;
 
-                    cleanK = cleanK + 3;
+                    timedK = timedK + 3;
 
                     // download url
                     string[] dateArray = new string[2];
-                    string chewDate = cleanDates[i].Split(new char[] { '>' })[1];
+                    string chewDate = timedDates[i].Split(new char[] { '>' })[1];
 
                     // get url address
-                    string url = cleanDates[i].Split(new char[] { '"' })[0];
+                    string url = timedDates[i].Split(new char[] { '"' })[0];
                     url = "https://my.bigpond.com/mybigpond/myaccount/myusage/daily/default.do" + url;
 
                     dateArray[0] = chewDate;
                     dateArray[1] = url;
                     KeyValuePair<string[], DateTime> chewed_date = new KeyValuePair<string[], DateTime>(dateArray, Convert.ToDateTime(dateArray[0], System.Globalization.CultureInfo.CurrentCulture));
 
-                    cleanMonthly.Add(chewed_date, row);
+                    timedMonthly.Add(chewed_date, row);
                 }
 
-                return cleanMonthly;
+                return timedMonthly;
             }
         }
 
