@@ -44,7 +44,7 @@ namespace BigPondUsage
     {
         int startLength = start.Length;
         int endLength = end.Length;
-        var substring = new System.Collections.ObjectModel.Collection<string>();
+        var substrings = new System.Collections.ObjectModel.Collection<string>();
         int beginSubStr = 0;
         int endSubStr = 0;
         try
@@ -54,14 +54,14 @@ namespace BigPondUsage
             {
                 if (text.IndexOf(start, System.StringComparison.CurrentCulture) != -1)
                 {
-                    substring.Add(text.Substring(text.IndexOf(start, System.StringComparison.CurrentCulture) + startLength, text.Length - (text.IndexOf(start, System.StringComparison.CurrentCulture) + startLength)));
+                    substrings.Add(text.Substring(text.IndexOf(start, System.StringComparison.CurrentCulture) + startLength, text.Length - (text.IndexOf(start, System.StringComparison.CurrentCulture) + startLength)));
                 }
             }
             else if (string.IsNullOrEmpty(start))
             {
                 // If the end marker is absent, IndexOf returns -1 and Substring throws. The
                 // exception is caught, so the result is an empty string.
-                substring.Add(text.Substring(0, text.IndexOf(end, System.StringComparison.CurrentCulture)));
+                substrings.Add(text.Substring(0, text.IndexOf(end, System.StringComparison.CurrentCulture)));
             }
             else
             {
@@ -70,7 +70,7 @@ namespace BigPondUsage
                     beginSubStr += startLength;
                     if ((endSubStr = text.IndexOf(end, beginSubStr, System.StringComparison.CurrentCulture)) != -1)
                     {
-                        substring.Add(text.Substring(beginSubStr, endSubStr - beginSubStr));
+                        substrings.Add(text.Substring(beginSubStr, endSubStr - beginSubStr));
                         // Searching resumes after the end marker, so matches never overlap.
                         beginSubStr = endSubStr + endLength;
                     }
@@ -87,13 +87,13 @@ namespace BigPondUsage
         {
             // No match, or a swallowed exception, yields a single empty string rather than an
             // empty collection.
-            if (substring.Count <= 0)
+            if (substrings.Count <= 0)
             {
-                substring.Add("");
+                substrings.Add("");
             }
         }
 
-        return substring;
+        return substrings;
     }
 }
 }
