@@ -662,17 +662,17 @@ namespace BigPondUsage
                             // no hours, maybe minutes, then seconds
                             if (String.IsNullOrEmpty(Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Min")))
                             {
-                                string Seconds = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Sec");
+                                string secondsText = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Sec");
                                 // Colons are removed, so a seconds value such as "0:45" reads as
                                 // 45.
-                                Seconds = Seconds.Replace(":", "");
-                                usage = Convert.ToDouble(Seconds, new System.Globalization.NumberFormatInfo());
+                                secondsText = secondsText.Replace(":", "");
+                                usage = Convert.ToDouble(secondsText, new System.Globalization.NumberFormatInfo());
                             }
                             else
                             {
-                                string Minutes = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Min");
+                                string minutesText = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Min");
                                 char[] charSeparators = new char[] { ':' };
-                                string[] splitString = Minutes.Split(charSeparators, 3);
+                                string[] splitString = minutesText.Split(charSeparators, 3);
 
                                 // in minutes there is a bug at bigpond where the number is output as 005:00 or 02:01
                                 if (splitString.Length == 2)
@@ -691,9 +691,9 @@ namespace BigPondUsage
                         }
                         else
                         {
-                            string Hours = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Hour");
+                            string hoursText = Utils.substring(myUsageHtml, "<td colspan=\"2\" style=\"vertical-align:bottom\"><strong>", " Hour");
                             char[] charSeparators = new char[] { ':' };
-                            string[] splitString = Hours.Split(charSeparators, 3);
+                            string[] splitString = hoursText.Split(charSeparators, 3);
                             double hours = Convert.ToDouble(splitString[0], new System.Globalization.NumberFormatInfo());
                             double minutes = Convert.ToDouble(splitString[1], new System.Globalization.NumberFormatInfo());
                             double seconds = Convert.ToDouble(splitString[2], new System.Globalization.NumberFormatInfo());
